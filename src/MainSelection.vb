@@ -10,7 +10,7 @@ Partial Public Class MainSelection
     Dim Test As Boolean = False
     Private Declare Function mciSendString Lib "winmm.dll" Alias "mciSendStringA" ( _
         ByVal lpstrCommand As String, _
-        ByVal lpstrReturnString As String, _
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpstrReturnString As String, _
         ByVal uReturnLength As Integer, _
         ByVal hwndCallback As IntPtr) As Integer
 
@@ -288,8 +288,41 @@ Partial Public Class MainSelection
 
     End Sub
 
+    ''' <summary>
+    ''' Finds the button of the current page under the pointer. Entering one plays SelectMove and
+    ''' starts its highlight (the red flash and colour cycle on the stage pages, the pulse
+    ''' elsewhere); leaving every button draws the page still. Nothing changes during a fade.
+    ''' </summary>
     Private Sub Form1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
-
+        MouseX = e.X
+        MouseY = e.Y
+        If TimerStart.Enabled = False And Trigger(0) <> 1 And Trigger(0) <> 2 Then
+            Dim TouchPoint As New Point()
+            If ButtonRegion.IsVisible(MouseX, MouseY) Then
+                For Counter = 1 To AllButtonMax(ButtonBoolean)
+                    If AllButtonRegion(ButtonBoolean, Counter).IsVisible(MouseX, MouseY) Then
+                        TouchPoint = New Point(ButtonBoolean, Counter)
+                    End If
+                Next
+            End If
+            If TouchPoint <> New Point() Then
+                If TouchPoint <> whichButton Then
+                    whichButton = TouchPoint
+                    ButtonTouch = True
+                    retVal = mciSendString("seek SelectMove to start", vbNullString, 0, 0)
+                    retVal = mciSendString("play SelectMove", vbNullString, 0, 0)
+                    If ButtonBoolean = 1 Or ButtonBoolean = 2 Then
+                        Fade(6, ButtonBoolean)
+                    Else
+                        Fade(3, ButtonBoolean)
+                    End If
+                End If
+            ElseIf ButtonTouch = True Then
+                ButtonTouch = False
+                whichButton = TouchPoint
+                Fade(4, ButtonBoolean)
+            End If
+        End If
     End Sub
 
     Private Sub Form1_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseClick
@@ -446,6 +479,14 @@ Partial Public Class MainSelection
         Dim ugo As Integer = Point.X
         Path.AddPolygon(PutRectangle(AllButtonRectanlge(Point.X, Point.Y).Location, AllButtonImage(Point.X, Point.Y).Size))
     End Sub
+
+    ''' <summary>
+    ''' The outline of one button: the four corners of the rectangle at Location of that Size.
+    ''' </summary>
+    Private Function PutRectangle(ByVal Location As Point, ByVal Size As Size) As Point()
+        Return New Point() {Location, New Point(Location.X + Size.Width, Location.Y), _
+            New Point(Location.X + Size.Width, Location.Y + Size.Height), New Point(Location.X, Location.Y + Size.Height)}
+    End Function
 
     ''' <summary>
     ''' Cuts one button image out of a shared picture. ToPoint is the source offset and FromPoint

@@ -128,6 +128,7 @@ Public Class MapDesign
         Me.Icon = My.Resources.test1
         ' The form is shown and focused here because the loop started below keeps Load from
         ' returning.
+        Me.Hide()
         Me.Show()
         Me.Focus()
         OSRun = True 'put in game loop on
@@ -187,6 +188,78 @@ Public Class MapDesign
             FPS()
         End While
     End Sub
+
+    ''' <summary>
+    ''' Draws one frame into OSBitmap and puts it on the window in one step: the visible map, the
+    ''' cursor, the codes while BlockCheck is on, and the palette with the chosen block and the
+    ''' description of the hovered one.
+    ''' </summary>
+    Sub GraphicRuns()
+        If OSBuffer Is Nothing Then
+            OSBuffer = Graphics.FromImage(OSBitmap)
+        End If
+        OSBuffer.Clear(Me.BackColor)
+        For i As Integer = 0 To SpecialLongWidth \ OSTileSize
+            For j As Integer = 0 To Me.Height \ OSTileSize
+                If i + OSMX >= 0 And i + OSMX <= MapSaveIntX And j + OSMY <= MapSaveIntY Then
+                    Dim Block As Integer = OSM(i + OSMX, j + OSMY, 0)
+                    If Block > 0 And Block < BlockRow.Length Then
+                        OSBuffer.DrawImage(OSTiles, New Rectangle(i * OSTileSize, j * OSTileSize, OSTileSize, OSTileSize), _
+                            TileRectangle(BlockColumn(Block), BlockRow(Block)), GraphicsUnit.Pixel)
+                        If BlockCheck = True Then
+                            OSBuffer.DrawString(Block, Me.Font, Brushes.White, i * OSTileSize, j * OSTileSize)
+                        End If
+                    End If
+                End If
+            Next
+        Next
+        ' The brush covers one cell, or the 3x3 square around it while BlockBrushCounts is 2.
+        Dim BrushReach As Integer = BlockBrushCounts - 1
+        OSBuffer.DrawRectangle(Pens.Red, (CursorLocationX - BrushReach) * OSTileSize, (CursorLocationY - BrushReach) * OSTileSize, _
+            (2 * BrushReach + 1) * OSTileSize, (2 * BrushReach + 1) * OSTileSize)
+
+        OSBuffer.DrawImage(MapRightUI, SpecialLongWidth, 0)
+        ' The palette cells in the order mapdesign_MouseDown tests them, six to a row from y 224.
+        Dim PaletteBlocks() As Integer = {1, 3, 13, 14, 17, 18, 4, 5, 6, 7, 8, 9, 10, 2, 12, 20, 11, 21, 23, 24, 25}
+        For Cell As Integer = 0 To PaletteBlocks.Length - 1
+            OSBuffer.DrawImage(OSTiles, New Rectangle(SpecialLongWidth + (Cell Mod 6) * MapUIIconSize + 4, 224 + (Cell \ 6) * MapUIIconSize + 4, OSTileSize, OSTileSize), _
+                TileRectangle(BlockColumn(PaletteBlocks(Cell)), BlockRow(PaletteBlocks(Cell))), GraphicsUnit.Pixel)
+        Next
+        OSBuffer.DrawImage(MapRightIconShow, New Rectangle(SpecialLongWidth + 100, 16, 64, 64), _
+            TileRectangle(MapRightSourceX, MapRightSourceY), GraphicsUnit.Pixel)
+        OSBuffer.DrawImage(MapRightIcon, SpecialLongWidth + 6, 120)
+        OSBuffer.DrawString(DescripStrings(DescripInt) & "", Me.Font, Brushes.White, SpecialLongWidth + 12, 130)
+        OSGraphic.DrawImage(OSBitmap, 0, 0)
+    End Sub
+
+    ''' <summary>
+    ''' The tile sheet column of a block: the frame of the animated ones, as Functions_Tick
+    ''' counts them, and the palette's picture of the others.
+    ''' </summary>
+    Private Function BlockColumn(ByVal Block As Integer) As Integer
+        Select Case Block
+            Case 1
+                Return OSMAnimationTrap
+            Case 13, 17
+                Return OSMTrapUpAnim
+            Case 14, 18
+                Return OSMTrapDownAnim
+            Case 4, 6, 8
+                Return OSTeleportAnimTrap
+            Case 5, 7, 9
+                Return OSTeleportReceiveAnimTrap
+            Case 10
+                Return OSBlankAnimTrap
+            Case 11
+                Return 8 + OSShakeAnimtrap
+            Case 3, 2
+                Return 5
+            Case 12, 20
+                Return 7
+            Case Else
+                Return 0
+        End Select
+    End Function
 
     Private Sub FPS()
         ' Counts loop passes within one wall-clock second. When the second changes, MaxTicks gets

@@ -247,7 +247,7 @@ Public Class MapTest
     ' Declare API 
     Private Declare Function mciSendString Lib "winmm.dll" Alias _
             "mciSendStringA" (ByVal lpstrCommand As String, _
-            ByVal lpstrReturnString As String, ByVal uReturnLength _
+            <MarshalAs(UnmanagedType.LPStr)> ByVal lpstrReturnString As String, ByVal uReturnLength _
             As Integer, ByVal hwndCallback As IntPtr) As Integer
 
     ' Variables for sound 
@@ -274,6 +274,7 @@ Public Class MapTest
         Me.Icon = My.Resources.test1
         ' Load runs before the form is first shown, so the form is shown here; otherwise the loop
         ' would run on a hidden window.
+        Me.Hide()
         Me.Show()
         Me.Focus()
         OS_Settings()
@@ -822,6 +823,116 @@ Public Class MapTest
         End While
     End Sub
 
+    ''' <summary>
+    ''' Copies layer 0, which the map and the run change, into layer 1, which every check of the
+    ''' run reads. Then draws one frame into OSBitmap and puts it on the window: the map, the
+    ''' player at 5 tiles from the left, the effects, the counters, the top players and the win.
+    ''' </summary>
+    Private Sub GraphicsRun()
+        For X = 0 To MapSaveIntX
+            For Y = 0 To MapSaveIntY
+                OSM(X, Y, 1) = OSM(X, Y, 0)
+            Next
+        Next
+        If OSBuffer Is Nothing Then
+            OSBuffer = Graphics.FromImage(OSBitmap)
+        End If
+        OSBuffer.Clear(Me.BackColor)
+        If BlankBoolean = False Then
+            ' Column OSMX + i stands at i tiles plus MPosX pixels; OSMX may hold a part of a tile.
+            Dim FirstColumn As Integer = Math.Floor(OSMX)
+            For i As Integer = 0 To Width \ OSTileSize + 1
+                For j As Integer = 0 To Height \ OSTileSize
+                    If FirstColumn + i >= 0 And FirstColumn + i <= MapSaveIntX And j + OSMY <= MapSaveIntY Then
+                        Dim Block As Integer = OSM(FirstColumn + i, j + OSMY, 0)
+                        If Block > 0 And Block < BlockRow.Length Then
+                            OSBuffer.DrawImage(OSTiles, New Rectangle((FirstColumn + i - OSMX) * OSTileSize + MPosX + OSMShakeIntX, _
+                                j * OSTileSize + OSMShakeIntY, OSTileSize, OSTileSize), TileRectangle(BlockColumn(Block), BlockRow(Block)), GraphicsUnit.Pixel)
+                        End If
+                    End If
+                Next
+            Next
+        End If
+
+        If (MMaxSpeed + UBSpeed + OSBooster) >= 20 Then
+            OSBuffer.DrawImage(SpeedUpBitmap, New Rectangle(0, MainPosY, 5 * OSTileSize, OSTileSize), _
+                New Rectangle(0, SpeedUpAnimEff * OSTileSize, 5 * OSTileSize, OSTileSize), GraphicsUnit.Pixel)
+        End If
+        If PlayerDie = True Then
+            ' The death sprite is 64 pixels square and keeps to the cell the player died on while
+            ' the view slides on.
+            OSBuffer.DrawImage(OSChar, New Rectangle(5 * OSTileSize - MPosXDie, MainPosY - PlayerSizeYDebug, PlayerMaxSizeX, PlayerMaxSizeY), _
+                New Rectangle(PlayerAnimXInt * 64, PlayerAnimYInt * 64, PlayerMaxSizeX, PlayerMaxSizeY), GraphicsUnit.Pixel)
+        Else
+            OSBuffer.DrawImage(OSChar, New Rectangle(5 * OSTileSize, MainPosY, OSTileSize, OSTileSize), _
+                New Rectangle(PlayerSphereCountAnim * OSTileSize, PlayerSphereYInt * OSTileSize, OSTileSize, OSTileSize), GraphicsUnit.Pixel)
+            If PlayerBoostAnimUpDown(0) = True Or PlayerBoostAnimUpDown(1) = True Then
+                OSBuffer.DrawImage(OSChar, New Rectangle(5 * OSTileSize, MainPosY + PlayerBoostLocY, OSTileSize, 2 * OSTileSize), _
+                    New Rectangle(PlayerBoostAnimCount * OSTileSize, PlayerBoostAnimIntY * OSTileSize, OSTileSize, 2 * OSTileSize), GraphicsUnit.Pixel)
+            End If
+        End If
+        If LBBoolean = True Then
+            OSBuffer.DrawImage(LBBitmap, New Rectangle(6 * OSTileSize, MainPosY, Width - 6 * OSTileSize, OSTileSize), _
+                TileRectangle(LBAnimRun, 14), GraphicsUnit.Pixel)
+        End If
+        If ReadyBoolean = -1 Then
+            ' Twelve frames of 100 pixels, one under the other.
+            OSBuffer.DrawImage(ReadyBitmap, New Rectangle((Width - ReadyBitmap.Width) \ 2, (Height - 100) \ 2, ReadyBitmap.Width, 100), _
+                New Rectangle(0, ReadyAnimInt * 100, ReadyBitmap.Width, 100), GraphicsUnit.Pixel)
+        End If
+
+        OSBuffer.DrawString("Distance " & Format(OSDistanceCount, "0") & "   Time " & Format(OSDistanceFinalTime, "0.00") & _
+            "   Bonus " & Format(GameFinalBonus, "0"), Font, Brushes.White, 6 * OSTileSize, 4)
+        If StageString <> "" Then
+            OSBuffer.DrawString(StageString, Font, Brushes.White, Width - 260, 40)
+            OSBuffer.DrawString(StageDistString, Font, Brushes.White, Width - 140, 40)
+        End If
+        If GameVictory = True Then
+            Static WinFont As New Font(Font.FontFamily, 28, FontStyle.Bold)
+            OSBuffer.DrawString("Finish", WinFont, Brushes.White, Math.Max(Width + GameWinXInt, (Width - 120) \ 2), (Height - 40) \ 2)
+        End If
+        OSGraphic.DrawImage(OSBitmap, 0, 0)
+        PowerUpGraphics()
+    End Sub
+
+    ''' <summary>
+    ''' The tile sheet column of a block: the frame that BlocksAnimation and TeleportTraps count
+    ''' for it.
+    ''' </summary>
+    Private Function BlockColumn(ByVal Block As Integer) As Integer
+        Select Case Block
+            Case 1
+                Return BasicAnimCount
+            Case 2
+                Return OSBoosterAnimBlock
+            Case 3
+                Return SlowAnimCount
+            Case 12
+                Return PowerAnimBlock
+            Case 16
+                Return BoundAnimCount
+            Case 21, 22
+                Return FlagAnimInt
+            Case 13, 17
+                Return OSMTrapUpAnim
+            Case 14, 18
+                Return OSMTrapDownAnim
+            Case 15, 19
+                Return OSMAnimationTrap
+            Case 4, 6, 8
+                Return OSTeleportAnimTrap
+            Case 5, 7, 9
+                Return OSTeleportReceiveAnimTrap
+            Case 10
+                Return OSBlankAnimTrap
+            Case 11
+                Return 8 + OSShakeAnimtrap
+            Case 20
+                Return 7
+            Case Else
+                Return 0
+        End Select
+    End Function
     ''' <summary>
     ''' A 12 in the player's cell or the one ahead starts the roulette. Further ones are ignored
     ''' while PowerUpBoolean is set.
