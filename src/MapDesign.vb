@@ -376,6 +376,9 @@ Public Class MapDesign
                 ' OSRun is cleared first so the loop in OS_AppRun exits.
                 OSRun = False
                 Application.Restart()
+                ' Under Mono the DoEvents loop this runs in takes the quit message of Restart, so
+                ' the old process would run on unseen: it ends here.
+                End
             Case Keys.S
                 BlockCheck = Not (BlockCheck)
             Case Keys.D1
@@ -416,6 +419,9 @@ Public Class MapDesign
 
             End If
         End If
+        ' Under Mono a dialog or a test run leaves the keyboard with no window, so the designer
+        ' takes it back.
+        Me.Focus()
 
     End Sub
 
@@ -851,6 +857,7 @@ Public Class MapDesign
 
         End If
         BlockBrushFunction()
+        Me.Focus()
 
     End Sub
 

@@ -1541,6 +1541,9 @@ Public Class MapTest
                         OSRun = False
                         Me.Close()
                         Application.Restart()
+                        ' Under Mono the DoEvents loop this runs in takes the quit message of Restart, so
+                        ' the old process would run on unseen: it ends here.
+                        End
                     End If
                 Catch ex As Exception
                 End Try
@@ -1666,6 +1669,9 @@ Public Class MapTest
                     MapDesign.Show()
                 Else
                     Application.Restart()
+                    ' Under Mono the DoEvents loop this runs in takes the quit message of Restart, so
+                    ' the old process would run on unseen: it ends here.
+                    End
                 End If
             Case Keys.C
                 ' Each cheat key restarts the 20-tick window.
