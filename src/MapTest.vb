@@ -536,7 +536,7 @@ Public Class MapTest
                 For XX = 0 To MapSaveIntX
 
                     For XY = 0 To MapSaveIntY
-                        If OSM(XX, XY, 0) = 20 Then
+                        If OSM(XX, XY, 2) = 20 Then
                             OSMX = XX - 5
                             MainPosX = (XX - 5) * OSTileSize
                             MainPosY = (XY - 5) * OSTileSize
@@ -781,7 +781,7 @@ Public Class MapTest
 
     ''' <summary>
     ''' Places the player on start marker 20 in layer 0. The last marker found wins, and the marker
-    ''' is cleared so it is not drawn.
+    ''' is cleared so it is not drawn; layer 2 keeps it for the respawn in AnimationRun.
     ''' </summary>
     Public Sub OS_Settings()
         ' Draws straight onto the window. OSBitmap takes the form's size at this moment.
@@ -801,6 +801,7 @@ Public Class MapTest
                     MainPosY = (XY - 5) * OSTileSize
 
                     OSM(XX, XY, 0) = 0
+                    OSM(XX, XY, 2) = 20
                 End If
             Next
         Next
