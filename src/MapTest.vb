@@ -934,6 +934,7 @@ Public Class MapTest
                 Return 0
         End Select
     End Function
+
     ''' <summary>
     ''' A 12 in the player's cell or the one ahead starts the roulette. Further ones are ignored
     ''' while PowerUpBoolean is set.

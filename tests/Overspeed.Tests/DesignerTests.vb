@@ -184,7 +184,7 @@ Public Class DesignerTests
                        Assert.Equal(1, Cell(Designer, 15, 10))
                        File.Delete(SavedMap("t_open"))
 
-                       Dim Broken As String = Path.GetTempFileName()
+                       Dim Broken As String = Path.Combine(Path.GetTempPath(), "overspeed-broken.omp")
                        File.WriteAllText(Broken, "0,x,0," & vbNewLine)
                        Designer.MapLoading(Broken)
                        Assert.Contains("Load Fail", Driver.Messages)

@@ -233,7 +233,7 @@ Public Class GameTests
     Public Sub AMapThatCannotBeReadShowsLoadFail()
         OnUiThread(Sub()
                        Dim Driver As New Driver
-                       Dim Broken As String = Path.GetTempFileName()
+                       Dim Broken As String = Path.Combine(Path.GetTempPath(), "overspeed-broken.omp")
                        File.WriteAllText(Broken, "0,x,0," & vbNewLine)
                        Dim Game As New MapTest
                        Leftovers.Add(Game)

@@ -114,7 +114,7 @@ Friend Module Helpers
             Next
             Text.AppendLine()
         Next
-        Dim FileName As String = Path.GetTempFileName()
+        Dim FileName As String = Path.Combine(Path.GetTempPath(), "overspeed-test.omp")
         File.WriteAllText(FileName, Text.ToString())
         Return FileName
     End Function
