@@ -4,8 +4,8 @@ Imports System.Collections
 Imports System.Threading
 
 ''' <summary>
-''' Reaches the forms' own members, runs each test on a thread of its own (so the program's
-''' default form instances are new for every test), and pumps the forms' timers.
+''' Reaches the forms' own members, runs the tests on one thread that disposes each test's forms
+''' (so the program's default form instances are new for every test), and pumps the forms' timers.
 ''' </summary>
 Friend Module Helpers
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
