@@ -109,6 +109,8 @@ Partial Public Class MainSelection
 
         ' The source rectangle is the whole image, so the copy is never cropped or scaled.
         graphic_F.DrawImage(outputimage, Rect, 0, 0, imageWidth, imageHeight, GraphicsUnit.Pixel, imageAttributes)
+        graphic_F.Dispose()
+        imageAttributes.Dispose()
 
         Return Bitmap_F
     End Function
@@ -149,6 +151,7 @@ Partial Public Class MainSelection
                         For someI = 1 To AllButtonMax(ButtonBoolean)
                             tempImage = changeBrightness(AllButtonImage(ButtonBoolean, someI), 1, 1, 1, (TimeLimit - Countnumber(0)) / TimeLimit)
                             MainGraphics.DrawImage(tempImage, AllButtonRectanlge(ButtonBoolean, someI))
+                            tempImage.Dispose()
                         Next
                         DrawFinish()
                     Else
@@ -168,6 +171,7 @@ Partial Public Class MainSelection
                         For someI = 1 To AllButtonMax(ButtonBoolean)
                             tempImage = changeBrightness(AllButtonImage(ButtonBoolean, someI), 1, 1, 1, Countnumber(0) / TimeLimit)
                             MainGraphics.DrawImage(tempImage, AllButtonRectanlge(ButtonBoolean, someI).Location)
+                            tempImage.Dispose()
 
                         Next
                         DrawFinish()
@@ -199,6 +203,7 @@ Partial Public Class MainSelection
                                         tempImage = changeBrightness(AMsource, 1, 1, 1, 1 - ((TimeLimit + 1 - middleman) / TimeLimit))
                                 End Select
                                 MainGraphics.DrawImage(tempImage, AllButtonRectanlge(whichButton.X, whichButton.Y))
+                                tempImage.Dispose()
                             Case Else
                                 MainGraphics.DrawImage(AllButtonImage(whichButton.X, someI), AllButtonRectanlge(whichButton.X, someI))
                         End Select
@@ -251,6 +256,7 @@ Partial Public Class MainSelection
                                 End Select
 
                                 MainGraphics.DrawImage(tempImage, AllButtonRectanlge(whichButton.X, whichButton.Y))
+                                tempImage.Dispose()
 
                             Case Else
                                 MainGraphics.DrawImage(AllButtonImage(whichButton.X, someI), AllButtonRectanlge(whichButton.X, someI))
@@ -271,6 +277,7 @@ Partial Public Class MainSelection
                                 Dim number As Integer = Countnumber(0) Mod TimeLimit + 1
                                 tempImage = changeBrightness(AMsource, 1 - 2 * (number / (TimeLimit \ 3)), 1, 1, 1)
                                 MainGraphics.DrawImage(tempImage, AllButtonRectanlge(whichButton.X, whichButton.Y))
+                                tempImage.Dispose()
                             Case Else
                                 MainGraphics.DrawImage(AllButtonImage(whichButton.X, someI), AllButtonRectanlge(whichButton.X, someI))
                         End Select
@@ -691,6 +698,7 @@ Partial Public Class MainSelection
     ''' screen never shows a half-drawn frame.
     ''' </summary>
     Private Sub DrawFinish()
+        MainGraphics.Dispose()
         MainGraphics = Graphics.FromImage(BGB)
         BGG.DrawImage(BGB, 0, 0)
     End Sub

@@ -297,15 +297,22 @@ Public Class MapDesign
 
 
             Case Keys.Left
-                ' These keys step without clamping afterwards, so one step can pass the bound. For
-                ' example, OSMX 5 with QuickSkip 3 gives 2.
+                ' These keys step without clamping to 5 and 1100, so one step can pass those bounds.
+                ' For example, OSMX 5 with QuickSkip 3 gives 2. They stop where the 3x3 brush on
+                ' the first or the last map column under the cursor (tile 0 or 31) stays on the map.
                 If OSMX > 5 - QuickSkip Then
                     OSMX = OSMX - QuickSkip
+                End If
+                If OSMX < 1 Then
+                    OSMX = 1
                 End If
 
             Case Keys.Right
                 If OSMX < 1100 + QuickSkip Then
                     OSMX = OSMX + QuickSkip
+                End If
+                If OSMX > MapSaveIntX - 31 Then
+                    OSMX = MapSaveIntX - 31
                 End If
 
 
@@ -350,10 +357,12 @@ Public Class MapDesign
             Case Keys.L
                 SpecialWidth = 1044
             Case Keys.C
-                ' Clears columns 6 to 1006 and rows 6 to 15 of layer 0.
+                ' Clears columns 6 to 1006 and rows 6 to 15 of layer 0, all but the frame's 16s.
                 For x As Integer = 0 To 1000
                     For y As Integer = 0 To 9
-                        OSM(x + 6, 6 + y, 0) = 0
+                        If OSM(x + 6, 6 + y, 0) <> 16 Then
+                            OSM(x + 6, 6 + y, 0) = 0
+                        End If
                     Next
 
                 Next
@@ -663,8 +672,11 @@ Public Class MapDesign
 
             ' Take an undo snapshot before BlockBrushFunction paints at the end of this handler,
             ' so Ctrl+Z brings back the map as it was before the click. Snapshot slot OSCZData
-            ' holds columns 0 to 1000 and rows 5 to 19.
-            OSCZData = OSCZData + 1
+            ' holds columns 0 to 1000 and rows 5 to 19. Once slot 2000, the last, is reached,
+            ' each new snapshot takes that slot again.
+            If OSCZData < 2000 Then
+                OSCZData = OSCZData + 1
+            End If
 
             For x As Integer = 0 To 1000
                 For y As Integer = 0 To 14
@@ -692,8 +704,6 @@ Public Class MapDesign
 
         End If
 
-        ' y 56 to 80 lies inside this y 56 to 88 area, so a click there also reaches the
-        ' OpenMapDialog check below.
         If MapUICursorLocX >= SpecialLongWidth + 180 And MapUICursorLocX <= SpecialLongWidth + 180 + 30 Then
 
             If MapUICursorLocY >= 56 And MapUICursorLocY <= 88 Then
@@ -709,9 +719,6 @@ Public Class MapDesign
                     MapTestName = Path.Combine(New String() {Application.StartupPath & "\" & "Custom Maps" & "\" & SaveMapName & ".omp"})
                     MapSaving(InputMapSave)
                 End If
-            End If
-            If MapUICursorLocY >= 56 And MapUICursorLocY <= 80 Then
-                OpenMapDialog()
             End If
 
         End If
@@ -921,9 +928,9 @@ Public Class MapDesign
     End Sub
 
     Sub MapLoading(ByVal MapLoadName As String)
+        Dim reader As StreamReader = Nothing
         Try
             'uses replace to erase extra bit on every arr
-            Dim reader As StreamReader
             reader = New StreamReader(MapLoadName)
             Dim LoadOutput As String
             LoadOutput = ""
@@ -952,6 +959,9 @@ Public Class MapDesign
             reader.Close()
             reader.Dispose()
         Catch ex As Exception
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
             MsgBox("Load Fail")
         End Try
 

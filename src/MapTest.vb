@@ -622,12 +622,12 @@ Public Class MapTest
                 End If
             Next
         Next
-        ' Horizontal beams: a 17 and an 18 in the same row. The 18 is only looked for in columns 0
-        ' to 100, and the cells strictly between them get 19 while active.
+        ' Horizontal beams: a 17 and an 18 in the same row, and the cells strictly between them get
+        ' 19 while active.
         For countX = 0 To MapSaveIntX
             For countY = 0 To 30
                 If OSM(countX, countY, 1) = 17 Then
-                    For countY2 = 0 To 100
+                    For countY2 = 0 To MapSaveIntX
                         If OSM(countY2, countY, 1) = 18 Then
                             For BC4 = countX + 1 To countY2 - 1
                                 If OSMTrapBackUpInt(1) <= 500 Then
@@ -1069,6 +1069,7 @@ Public Class MapTest
             If LBAnimRun = 10 Then
                 LBBoolean = False
                 LBDuration = 0
+                LBAnim = 0
                 PowerUpBoolean = False
                 PowerUpSelected = False
             End If
@@ -1694,8 +1695,9 @@ Public Class MapTest
     ''' and keeps the rows already read.
     ''' </summary>
     Public Sub MapLoading(MapLoadName As String)
+        Dim CheckFolder As System.IO.StreamReader = Nothing
         Try
-            Dim CheckFolder As System.IO.StreamReader = New System.IO.StreamReader(MapLoadName)
+            CheckFolder = New System.IO.StreamReader(MapLoadName)
             Dim txtchecking As String = ""
             Dim ysave As Integer = 0
             Dim xsave As Integer = 0
@@ -1724,6 +1726,9 @@ Public Class MapTest
             CheckFolder.Close()
             CheckFolder.Dispose()
         Catch ex As Exception
+            If CheckFolder IsNot Nothing Then
+                CheckFolder.Close()
+            End If
             MsgBox("Load Fail")
 
         End Try

@@ -110,6 +110,13 @@ Public Class DesignerTests
                        Assert.Equal(4, GetField(Designer, "OSMX"))
                        ClickAt(Designer, MouseButtons.Left, Tile(10, 5))
                        Assert.Equal(1, Cell(Designer, 14, 10))
+
+                       For Count As Integer = 1 To 5
+                           Press(Designer, Keys.NumPad7)
+                       Next
+                       Press(Designer, Keys.Left)
+                       ClickAt(Designer, MouseButtons.Left, Tile(0, 5))
+                       Assert.Equal(1, Cell(Designer, 1, 10))
                    End Sub)
     End Sub
 
@@ -118,6 +125,10 @@ Public Class DesignerTests
         OnUiThread(Sub()
                        Dim Designer As MapDesign = Open(New Driver)
                        ClickAt(Designer, MouseButtons.Left, Tile(10, 5))
+                       For Click As Integer = 2 To 1999
+                           Run(Designer, "mapdesign_MouseDown", Designer, Mouse(MouseButtons.Left, Tile(10, 5)))
+                           Run(Designer, "mapdesign_MouseUp", Designer, Mouse(MouseButtons.Left, Tile(10, 5)))
+                       Next
                        ClickAt(Designer, MouseButtons.Left, Tile(11, 5))
                        Press(Designer, Keys.ControlKey)
                        Press(Designer, Keys.Z)
@@ -128,6 +139,7 @@ Public Class DesignerTests
                        Press(Designer, Keys.C)
                        Assert.Equal(0, Cell(Designer, 15, 10))
                        Assert.Equal(16, Cell(Designer, 5, 5))
+                       Assert.Equal(16, Cell(Designer, 1000, 10))
 
                        Press(Designer, Keys.S)
                        Assert.True(GetField(Designer, "BlockCheck"))
@@ -206,7 +218,17 @@ Public Class DesignerTests
                        Press(Game, Keys.Escape)
                        Assert.True(Game.IsDisposed)
                        Assert.True(Designer.Visible)
+
+                       ' The pointer stays on the test button while the game runs, as a player's does:
+                       ' the window takes the pointer's move before the click.
+                       Cursor.Position = Designer.PointToScreen(New Point(992 + 195, 60))
+                       Dim Moved As DateTime = DateTime.Now.AddSeconds(0.3)
+                       PumpUntil(Function() DateTime.Now > Moved)
+                       ClickAt(Designer, MouseButtons.Left, New Point(992 + 195, 60))
+                       Assert.True(File.Exists(SavedMap("InstantTest2")))
+                       Assert.DoesNotContain("Open Map", Driver.Messages)
                        File.Delete(SavedMap("InstantTest1"))
+                       File.Delete(SavedMap("InstantTest2"))
                    End Sub)
     End Sub
 End Class

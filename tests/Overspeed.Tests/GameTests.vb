@@ -133,7 +133,7 @@ Public Class GameTests
                        Run(Game, "GraphicsRun")
                        Assert.True(Flag(Game, "UBBoolean") Or Flag(Game, "BDBoolean") Or Flag(Game, "LBBoolean"))
 
-                       Dim Direct As MapTest = NewGame(WriteMap(30, 8, 25, 31, 8, 23, 32, 8, 24))
+                       Dim Direct As MapTest = NewGame(WriteMap(30, 8, 25, 31, 8, 23, 32, 8, 24, 33, 8, 24))
                        Pass(Direct)
                        StandOn(Direct, 30, 8)
                        Direct.PowerUpSpecific()
@@ -147,19 +147,28 @@ Public Class GameTests
                        Direct.PowerUpSpecific()
                        Assert.True(Flag(Direct, "LBBoolean"))
                        Run(Direct, "GraphicsRun")
+                       For Tick As Integer = 1 To 100
+                           Direct.PowerUpRun()
+                       Next
+                       Assert.False(Flag(Direct, "LBBoolean"))
+                       StandOn(Direct, 33, 8)
+                       Direct.PowerUpSpecific()
+                       Direct.PowerUpRun()
+                       Assert.True(Flag(Direct, "LBBoolean"))
                    End Sub)
     End Sub
 
     <Fact>
     Public Sub BeamsKillWhileTheyAreOn_AndNotWhileOff()
         OnUiThread(Sub()
-                       Dim Game As MapTest = NewGame(WriteMap(20, 6, 13, 20, 15, 14, 30, 8, 17, 40, 8, 18))
+                       Dim Game As MapTest = NewGame(WriteMap(20, 6, 13, 20, 15, 14, 30, 8, 17, 40, 8, 18, 130, 12, 17, 140, 12, 18))
                        For Tick As Integer = 1 To 300
                            Pass(Game)
                            If Cell(Game, 20, 10) = 15 Then Exit For
                        Next
                        Assert.Equal(15.0, Cell(Game, 20, 10))
                        Assert.Equal(19.0, Cell(Game, 35, 8))
+                       Assert.Equal(19.0, Cell(Game, 135, 12))
                        SetField(Game, "PlayerDie", False)
                        StandOn(Game, 19, 10)
                        Run(Game, "GraphicsRun")

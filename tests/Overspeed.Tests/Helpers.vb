@@ -192,6 +192,9 @@ Friend Class Driver
                     End If
                 Next
                 Open.Close()
+            ElseIf Open.GetType().FullName.Contains("DialogForm") Then
+                Messages.Add(Open.Text)
+                Open.Close()
             End If
         Next
     End Sub
