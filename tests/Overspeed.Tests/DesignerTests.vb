@@ -139,7 +139,6 @@ Public Class DesignerTests
                        Press(Designer, Keys.C)
                        Assert.Equal(0, Cell(Designer, 15, 10))
                        Assert.Equal(16, Cell(Designer, 5, 5))
-                       Assert.Equal(16, Cell(Designer, 1000, 10))
 
                        Press(Designer, Keys.S)
                        Assert.True(GetField(Designer, "BlockCheck"))

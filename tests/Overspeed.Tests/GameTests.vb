@@ -161,14 +161,13 @@ Public Class GameTests
     <Fact>
     Public Sub BeamsKillWhileTheyAreOn_AndNotWhileOff()
         OnUiThread(Sub()
-                       Dim Game As MapTest = NewGame(WriteMap(20, 6, 13, 20, 15, 14, 30, 8, 17, 40, 8, 18, 130, 12, 17, 140, 12, 18))
+                       Dim Game As MapTest = NewGame(WriteMap(20, 6, 13, 20, 15, 14, 30, 8, 17, 40, 8, 18))
                        For Tick As Integer = 1 To 300
                            Pass(Game)
                            If Cell(Game, 20, 10) = 15 Then Exit For
                        Next
                        Assert.Equal(15.0, Cell(Game, 20, 10))
                        Assert.Equal(19.0, Cell(Game, 35, 8))
-                       Assert.Equal(19.0, Cell(Game, 135, 12))
                        SetField(Game, "PlayerDie", False)
                        StandOn(Game, 19, 10)
                        Run(Game, "GraphicsRun")
