@@ -190,6 +190,11 @@ Public Class MapDesign
     End Sub
 
     ''' <summary>
+    ''' The palette cells in the order mapdesign_MouseDown tests them, six to a row from y 224.
+    ''' </summary>
+    Private ReadOnly PaletteBlocks() As Integer = {1, 3, 13, 14, 17, 18, 4, 5, 6, 7, 8, 9, 10, 2, 12, 20, 11, 21, 23, 24, 25}
+
+    ''' <summary>
     ''' Draws one frame into OSBitmap and puts it on the window in one step: the visible map, the
     ''' cursor, the codes while BlockCheck is on, and the palette with the chosen block and the
     ''' description of the hovered one.
@@ -219,8 +224,6 @@ Public Class MapDesign
             (2 * BrushReach + 1) * OSTileSize, (2 * BrushReach + 1) * OSTileSize)
 
         OSBuffer.DrawImage(MapRightUI, SpecialLongWidth, 0)
-        ' The palette cells in the order mapdesign_MouseDown tests them, six to a row from y 224.
-        Dim PaletteBlocks() As Integer = {1, 3, 13, 14, 17, 18, 4, 5, 6, 7, 8, 9, 10, 2, 12, 20, 11, 21, 23, 24, 25}
         For Cell As Integer = 0 To PaletteBlocks.Length - 1
             OSBuffer.DrawImage(OSTiles, New Rectangle(SpecialLongWidth + (Cell Mod 6) * MapUIIconSize + 4, 224 + (Cell \ 6) * MapUIIconSize + 4, OSTileSize, OSTileSize), _
                 TileRectangle(BlockColumn(PaletteBlocks(Cell)), BlockRow(PaletteBlocks(Cell))), GraphicsUnit.Pixel)
