@@ -300,7 +300,7 @@ Partial Public Class MainSelection
     ''' starts its highlight (the red flash and colour cycle on the stage pages, the pulse
     ''' elsewhere); leaving every button draws the page still. Nothing changes during a fade.
     ''' </summary>
-    Private Sub Form1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
+    Private Sub MainSelection_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
         MouseX = e.X
         MouseY = e.Y
         If TimerStart.Enabled = False And Trigger(0) <> 1 And Trigger(0) <> 2 Then
@@ -332,7 +332,7 @@ Partial Public Class MainSelection
         End If
     End Sub
 
-    Private Sub Form1_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseClick
+    Private Sub MainSelection_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseClick
         Dim TempPoint As New Point()
         ' Clicks are ignored until the one-shot setup in TimerStart_Tick has run. They are also
         ' ignored during fades (states 1, 2) and during state 4.

@@ -103,7 +103,7 @@ Public Class MapDesign
     Dim MapAbleDraw As Boolean = True
     Dim test() As Integer = {1, 2, 3, 4, 5, 6}
     ''' <summary>
-    ''' Only indices 0 to 9 are filled in Form1_Load, and the others stay Nothing.
+    ''' Only indices 0 to 9 are filled in MapDesign_Load, and the others stay Nothing.
     ''' </summary>
     Dim DescripStrings(18) As String
     Dim DescripInt As Integer
@@ -122,7 +122,7 @@ Public Class MapDesign
     Dim OSBuffer As Graphics
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MapDesign_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MainSelection.Close()
         MainSelection.Dispose()
         Me.Icon = My.Resources.test1
@@ -178,7 +178,7 @@ Public Class MapDesign
     End Sub
 
     ''' <summary>
-    ''' This loop runs inside Form1_Load, so Load does not return until OSRun turns false. DoEvents
+    ''' This loop runs inside MapDesign_Load, so Load does not return until OSRun turns false. DoEvents
     ''' is what lets mouse, key and timer events run in between.
     ''' </summary>
     Sub OS_AppRun()
@@ -276,7 +276,7 @@ Public Class MapDesign
         End If
     End Sub
 
-    Private Sub Form1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown 'keycommands
+    Private Sub MapDesign_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown 'keycommands
         Select Case e.KeyCode
             Case Keys.A
                 ' A clamps OSMX to at least 5 after stepping.
@@ -1040,7 +1040,7 @@ Public Class MapDesign
     End Sub
 
     Private Sub MapDesign_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Ends the loop in OS_AppRun so Form1_Load can return.
+        ' Ends the loop in OS_AppRun so MapDesign_Load can return.
         OSRun = False
     End Sub
 End Class

@@ -2,7 +2,7 @@
 Partial Class MapTest
     Inherits System.Windows.Forms.Form
 
-    'Form1 overrides dispose to clean up the component list.
+    'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try

@@ -259,7 +259,7 @@ Public Class MapTest
     ''' OS_LoadStuff must fill the trap tables before the loop checks them. OS_GraphicRun does not
     ''' return until OSRun is False, so it has to stay the last step.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MapTest_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If NonStage = False Then
             MapLoading(MapDesign.MapTestName)
         Else
@@ -1603,7 +1603,7 @@ Public Class MapTest
         FlagAnimInt = FlagInt Mod 10
 
     End Sub
-    Private Sub Form1_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
+    Private Sub MapTest_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
         Select Case e.KeyCode
             Case Keys.A, Keys.Left
                 MMaxInt = 10
@@ -1622,7 +1622,7 @@ Public Class MapTest
                 MDirB(3) = False
         End Select
     End Sub
-    Private Sub Form1_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub MapTest_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Select Case e.KeyCode
             Case Keys.A, Keys.Left
                 MMaxInt = 7

@@ -82,11 +82,11 @@ Friend Module Helpers
     End Sub
 
     Sub Press(ByVal Target As Form, ByVal Code As Keys)
-        Run(Target, "Form1_KeyDown", Target, New KeyEventArgs(Code))
+        Run(Target, Target.Name & "_KeyDown", Target, New KeyEventArgs(Code))
     End Sub
 
     Sub Release(ByVal Target As Form, ByVal Code As Keys)
-        Run(Target, "Form1_KeyUp", Target, New KeyEventArgs(Code))
+        Run(Target, Target.Name & "_KeyUp", Target, New KeyEventArgs(Code))
     End Sub
 
     Function Mouse(ByVal Button As MouseButtons, ByVal Where As Point) As MouseEventArgs

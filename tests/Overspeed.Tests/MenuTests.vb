@@ -21,12 +21,12 @@ Public Class MenuTests
     End Function
 
     Private Sub Hover(ByVal Menu As MainSelection, ByVal Where As Point)
-        Run(Menu, "Form1_MouseMove", Menu, Mouse(MouseButtons.None, Where))
+        Run(Menu, "MainSelection_MouseMove", Menu, Mouse(MouseButtons.None, Where))
     End Sub
 
     Private Sub Click(ByVal Menu As MainSelection, ByVal Where As Point)
         Hover(Menu, Where)
-        Run(Menu, "Form1_MouseClick", Menu, Mouse(MouseButtons.Left, Where))
+        Run(Menu, "MainSelection_MouseClick", Menu, Mouse(MouseButtons.Left, Where))
     End Sub
 
     ''' <summary>
