@@ -22,33 +22,33 @@ Partial Class ImageSource
     'No lo modifique con el editor de código.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.ahahaha = New System.Windows.Forms.PictureBox()
+        Me.MainUI = New System.Windows.Forms.PictureBox()
         Me.PowerUpImg = New System.Windows.Forms.PictureBox()
         Me.SpeedUp = New System.Windows.Forms.PictureBox()
         Me.Ready = New System.Windows.Forms.PictureBox()
-        Me.PictureBox4 = New System.Windows.Forms.PictureBox()
-        Me.PictureBox3 = New System.Windows.Forms.PictureBox()
-        Me.PictureBox2 = New System.Windows.Forms.PictureBox()
-        Me.PictureBox1 = New System.Windows.Forms.PictureBox()
-        CType(Me.ahahaha, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.DesignerUI = New System.Windows.Forms.PictureBox()
+        Me.Description = New System.Windows.Forms.PictureBox()
+        Me.Character = New System.Windows.Forms.PictureBox()
+        Me.Tiles = New System.Windows.Forms.PictureBox()
+        CType(Me.MainUI, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PowerUpImg, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.SpeedUp, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.Ready, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.PictureBox4, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.PictureBox3, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.DesignerUI, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.Description, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.Character, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.Tiles, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'ahahaha
+        'MainUI
         '
-        Me.ahahaha.BackColor = System.Drawing.Color.Black
-        Me.ahahaha.Image = My.Resources.Resources.MainUI
-        Me.ahahaha.Location = New System.Drawing.Point(847, 405)
-        Me.ahahaha.Name = "ahahaha"
-        Me.ahahaha.Size = New System.Drawing.Size(315, 371)
-        Me.ahahaha.TabIndex = 7
-        Me.ahahaha.TabStop = False
+        Me.MainUI.BackColor = System.Drawing.Color.Black
+        Me.MainUI.Image = My.Resources.Resources.MainUI
+        Me.MainUI.Location = New System.Drawing.Point(847, 405)
+        Me.MainUI.Name = "MainUI"
+        Me.MainUI.Size = New System.Drawing.Size(315, 371)
+        Me.MainUI.TabIndex = 7
+        Me.MainUI.TabStop = False
         '
         'PowerUpImg
         '
@@ -80,79 +80,79 @@ Partial Class ImageSource
         Me.Ready.TabIndex = 4
         Me.Ready.TabStop = False
         '
-        'PictureBox4
+        'DesignerUI
         '
-        Me.PictureBox4.BackColor = System.Drawing.Color.Black
-        Me.PictureBox4.Image = My.Resources.Resources.UI
-        Me.PictureBox4.Location = New System.Drawing.Point(903, -2)
-        Me.PictureBox4.Name = "PictureBox4"
-        Me.PictureBox4.Size = New System.Drawing.Size(315, 371)
-        Me.PictureBox4.TabIndex = 3
-        Me.PictureBox4.TabStop = False
+        Me.DesignerUI.BackColor = System.Drawing.Color.Black
+        Me.DesignerUI.Image = My.Resources.Resources.UI
+        Me.DesignerUI.Location = New System.Drawing.Point(903, -2)
+        Me.DesignerUI.Name = "DesignerUI"
+        Me.DesignerUI.Size = New System.Drawing.Size(315, 371)
+        Me.DesignerUI.TabIndex = 3
+        Me.DesignerUI.TabStop = False
         '
-        'PictureBox3
+        'Description
         '
-        Me.PictureBox3.BackColor = System.Drawing.Color.Black
-        Me.PictureBox3.Image = My.Resources.Resources.Descrip
-        Me.PictureBox3.Location = New System.Drawing.Point(496, 321)
-        Me.PictureBox3.Name = "PictureBox3"
-        Me.PictureBox3.Size = New System.Drawing.Size(148, 95)
-        Me.PictureBox3.TabIndex = 2
-        Me.PictureBox3.TabStop = False
+        Me.Description.BackColor = System.Drawing.Color.Black
+        Me.Description.Image = My.Resources.Resources.Descrip
+        Me.Description.Location = New System.Drawing.Point(496, 321)
+        Me.Description.Name = "Description"
+        Me.Description.Size = New System.Drawing.Size(148, 95)
+        Me.Description.TabIndex = 2
+        Me.Description.TabStop = False
         '
-        'PictureBox2
+        'Character
         '
-        Me.PictureBox2.BackColor = System.Drawing.Color.Black
-        Me.PictureBox2.Image = My.Resources.Resources._Char
-        Me.PictureBox2.Location = New System.Drawing.Point(496, 12)
-        Me.PictureBox2.Name = "PictureBox2"
-        Me.PictureBox2.Size = New System.Drawing.Size(401, 303)
-        Me.PictureBox2.TabIndex = 1
-        Me.PictureBox2.TabStop = False
+        Me.Character.BackColor = System.Drawing.Color.Black
+        Me.Character.Image = My.Resources.Resources._Char
+        Me.Character.Location = New System.Drawing.Point(496, 12)
+        Me.Character.Name = "Character"
+        Me.Character.Size = New System.Drawing.Size(401, 303)
+        Me.Character.TabIndex = 1
+        Me.Character.TabStop = False
         '
-        'PictureBox1
+        'Tiles
         '
-        Me.PictureBox1.BackColor = System.Drawing.SystemColors.ActiveCaptionText
-        Me.PictureBox1.Image = My.Resources.Resources.betatest
-        Me.PictureBox1.Location = New System.Drawing.Point(3, 12)
-        Me.PictureBox1.Name = "PictureBox1"
-        Me.PictureBox1.Size = New System.Drawing.Size(487, 639)
-        Me.PictureBox1.TabIndex = 0
-        Me.PictureBox1.TabStop = False
+        Me.Tiles.BackColor = System.Drawing.SystemColors.ActiveCaptionText
+        Me.Tiles.Image = My.Resources.Resources.betatest
+        Me.Tiles.Location = New System.Drawing.Point(3, 12)
+        Me.Tiles.Name = "Tiles"
+        Me.Tiles.Size = New System.Drawing.Size(487, 639)
+        Me.Tiles.TabIndex = 0
+        Me.Tiles.TabStop = False
         '
         'ImageSource
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1105, 819)
-        Me.Controls.Add(Me.ahahaha)
+        Me.Controls.Add(Me.MainUI)
         Me.Controls.Add(Me.PowerUpImg)
         Me.Controls.Add(Me.SpeedUp)
         Me.Controls.Add(Me.Ready)
-        Me.Controls.Add(Me.PictureBox4)
-        Me.Controls.Add(Me.PictureBox3)
-        Me.Controls.Add(Me.PictureBox2)
-        Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.DesignerUI)
+        Me.Controls.Add(Me.Description)
+        Me.Controls.Add(Me.Character)
+        Me.Controls.Add(Me.Tiles)
         Me.Name = "ImageSource"
         Me.Text = "ImageSource"
         Me.TransparencyKey = System.Drawing.Color.Transparent
-        CType(Me.ahahaha, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.MainUI, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.PowerUpImg, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.SpeedUp, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.Ready, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.PictureBox4, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.PictureBox3, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.DesignerUI, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.Description, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.Character, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.Tiles, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
-    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
-    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents Tiles As System.Windows.Forms.PictureBox
+    Friend WithEvents Character As System.Windows.Forms.PictureBox
+    Friend WithEvents Description As System.Windows.Forms.PictureBox
+    Friend WithEvents DesignerUI As System.Windows.Forms.PictureBox
     Friend WithEvents Ready As System.Windows.Forms.PictureBox
     Friend WithEvents SpeedUp As System.Windows.Forms.PictureBox
     Friend WithEvents PowerUpImg As System.Windows.Forms.PictureBox
-    Friend WithEvents ahahaha As System.Windows.Forms.PictureBox
+    Friend WithEvents MainUI As System.Windows.Forms.PictureBox
 End Class

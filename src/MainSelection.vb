@@ -511,7 +511,7 @@ Partial Public Class MainSelection
 
         Select Case Button.X
             Case 0
-                btmImage = My.Forms.ImageSource.ahahaha.Image
+                btmImage = My.Forms.ImageSource.MainUI.Image
                 LayoutNumber = 1
                 FromPoint = New Point(0, 0)
                 ' The size of the cut comes from ButtonLocation, so sizes must be set before
@@ -530,7 +530,7 @@ Partial Public Class MainSelection
 
             Case 1
 
-                btmImage = My.Forms.ImageSource.ahahaha.Image
+                btmImage = My.Forms.ImageSource.MainUI.Image
                 LayoutNumber = 1
                 FromPoint = New Point(0, 0)
                 BitmapSize = AllButtonRectanlge(Button.X, Button.Y).Size
@@ -550,7 +550,7 @@ Partial Public Class MainSelection
                 End Select
 
             Case 2
-                btmImage = My.Forms.ImageSource.ahahaha.Image
+                btmImage = My.Forms.ImageSource.MainUI.Image
                 LayoutNumber = 1
                 FromPoint = New Point(0, 0)
                 BitmapSize = AllButtonRectanlge(Button.X, Button.Y).Size

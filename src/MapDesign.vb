@@ -155,12 +155,12 @@ Public Class MapDesign
     Sub OS_Settings() 'objects
         OSGraphic = Me.CreateGraphics
         OSBitmap = New Bitmap(Me.Width, Me.Height)
-        OSTiles = New Bitmap(ImageSource.PictureBox1.Image)
+        OSTiles = New Bitmap(ImageSource.Tiles.Image)
 
-        OSChar = New Bitmap(ImageSource.PictureBox2.Image)
-        MapRightUI = New Bitmap(ImageSource.PictureBox4.Image)
-        MapRightIcon = New Bitmap(ImageSource.PictureBox3.Image)
-        MapRightIconShow = New Bitmap(ImageSource.PictureBox1.Image)
+        OSChar = New Bitmap(ImageSource.Character.Image)
+        MapRightUI = New Bitmap(ImageSource.DesignerUI.Image)
+        MapRightIcon = New Bitmap(ImageSource.Description.Image)
+        MapRightIconShow = New Bitmap(ImageSource.Tiles.Image)
     End Sub
 
     Sub OS_Startup()

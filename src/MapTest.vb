@@ -163,7 +163,7 @@ Public Class MapTest
     ''' Initializers like this run when the form is constructed, before Load, so ImageSource must be
     ''' usable at that point.
     ''' </summary>
-    Dim PowerUpIcons As Bitmap = New Bitmap(ImageSource.PictureBox1.Image)
+    Dim PowerUpIcons As Bitmap = New Bitmap(ImageSource.Tiles.Image)
     Dim PowerUpMainIcon As Bitmap
     Dim PowerUpDuration As Integer
     Dim PowerUpTrigger(4) As Boolean
@@ -178,7 +178,7 @@ Public Class MapTest
 
     Dim BDDuration As Integer
     Dim BDBoolean As Boolean = False
-    Dim BDBitmap As Bitmap = New Bitmap(ImageSource.PictureBox1.Image)
+    Dim BDBitmap As Bitmap = New Bitmap(ImageSource.Tiles.Image)
     Dim BDDistance As Integer
     Dim BDLocX As Double
     Dim BDLocY As Double
@@ -189,7 +189,7 @@ Public Class MapTest
     'Power UP 3
 
     Dim LBBoolean As Boolean = False 'Laser Beam, its a laser unleash a beam of chaos and destruction. guess the name.
-    Dim LBBitmap As Bitmap = New Bitmap(ImageSource.PictureBox1.Image)
+    Dim LBBitmap As Bitmap = New Bitmap(ImageSource.Tiles.Image)
     Dim LBDuration As Integer = 0
     Dim LBAnim As Integer
     Dim LBAnimRun As Integer
@@ -282,7 +282,7 @@ Public Class MapTest
         ' Base run speed. Holding A sets 7 and holding D sets 20.
         MMaxInt = 10
         StartTime = 0
-        PowerUpMainIcon = New Bitmap(ImageSource.PictureBox1.Image)
+        PowerUpMainIcon = New Bitmap(ImageSource.Tiles.Image)
         SoundLoads()
         OS_GraphicRun()
     End Sub
@@ -787,8 +787,8 @@ Public Class MapTest
         ' Draws straight onto the window. OSBitmap takes the form's size at this moment.
         OSGraphic = Me.CreateGraphics
         OSBitmap = New Bitmap(Width, Height)
-        OSTiles = New Bitmap(ImageSource.PictureBox1.Image)
-        OSChar = New Bitmap(ImageSource.PictureBox2.Image)
+        OSTiles = New Bitmap(ImageSource.Tiles.Image)
+        OSChar = New Bitmap(ImageSource.Character.Image)
         ReadyBitmap = New Bitmap(ImageSource.Ready.Image)
         SpeedUpBitmap = New Bitmap(ImageSource.SpeedUp.Image)
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Where each block code stands on the tile sheet (ImageSource.PictureBox1), in 32-pixel tiles:
+''' Where each block code stands on the tile sheet (ImageSource.Tiles), in 32-pixel tiles:
 ''' its row, indexed by the code. The forms choose the column, which steps through the frames of
 ''' the animated blocks.
 ''' </summary>

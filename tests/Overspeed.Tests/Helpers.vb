@@ -129,7 +129,7 @@ Friend Module Helpers
         Game.OS_LoadStuff()
         Game.OS_Settings()
         SetField(Game, "MMaxInt", 10)
-        SetField(Game, "PowerUpMainIcon", New Bitmap(Overspeed.My.MyProject.Forms.ImageSource.PictureBox1.Image))
+        SetField(Game, "PowerUpMainIcon", New Bitmap(Overspeed.My.MyProject.Forms.ImageSource.Tiles.Image))
         Return Game
     End Function
 
