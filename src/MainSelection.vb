@@ -29,7 +29,7 @@ Partial Public Class MainSelection
     Dim Countnumber(50) As Integer
 
     Private tempImage As Image
-    Private TempBoolean As Integer
+    Private NextPage As Integer
     Private polygonPoint() As Point = New Point() {New Point(32, 19), New Point(188, 19), New Point(166, 65), New Point(10, 65)}
     Private AnotherPolygonPoint() As Point = New Point() {New Point(0, 0), New Point(70, -10), New Point(50, 30), New Point(-5, 20)}
     Private ButtonRegion As Region
@@ -39,7 +39,7 @@ Partial Public Class MainSelection
     Private AllButtonRectanlge(10, 20) As Rectangle
     Private AllButtonRegion(10, 20) As Region
     Private AllButtonMax(10) As Integer
-    Private ButtonBoolean As Integer
+    Private CurrentPage As Integer
     Private MainPath As New System.Drawing.Drawing2D.GraphicsPath
     Private MainGraphics As Graphics
     Private BGB As New Bitmap(640, 460)
@@ -73,42 +73,40 @@ Partial Public Class MainSelection
 
     ''' <summary>
     ''' Returns a new bitmap the size of the source, drawn through a diagonal colour matrix. The
-    ''' argument is not changed. Rows run R, G, B, A, so "blue" scales the green channel and
-    ''' "Yellow" scales the blue channel. Factors below 0 clamp that channel to black. For example,
-    ''' alpha 0.5 draws the image at half opacity.
+    ''' argument is not changed. Factors below 0 clamp that channel to black. For example, alpha 0.5
+    ''' draws the image at half opacity.
     ''' </summary>
-    Private Function changeBrightness(ByRef outputimage As Image, ByVal red As Single, ByVal blue As Single, _
-                                         ByVal Yellow As Single, ByVal alpha As Single) As Image
+    Private Function changeBrightness(ByVal sourceImage As Image, ByVal red As Single, ByVal green As Single, _
+                                         ByVal blue As Single, ByVal alpha As Single) As Image
 
         Dim colorMatrix As ColorMatrix
         Dim graphic_F As Graphics
         Dim imageHeight As Integer
-        Dim zeroTonu As Single = 0
 
         colorMatrix = New ColorMatrix( _
              New Single()() _
              { _
                 New Single() {red, 0, 0, 0, 0}, _
-                New Single() {0, blue, 0, 0, 0}, _
-                New Single() {0, 0, Yellow, 0, 0}, _
+                New Single() {0, green, 0, 0, 0}, _
+                New Single() {0, 0, blue, 0, 0}, _
                 New Single() {0, 0, 0, alpha, 0}, _
-                New Single() {zeroTonu, zeroTonu, zeroTonu, 0, 1} _
+                New Single() {0, 0, 0, 0, 1} _
              })
         Dim imageAttributes As ImageAttributes = New ImageAttributes()
-        Dim Rect As Rectangle = Rectangle.Round(outputimage.GetBounds(GraphicsUnit.Pixel))
+        Dim Rect As Rectangle = Rectangle.Round(sourceImage.GetBounds(GraphicsUnit.Pixel))
         Dim Bitmap_F As Bitmap
         Dim imageWidth As Integer
 
         imageAttributes.SetColorMatrix(colorMatrix)
 
-        imageWidth = outputimage.Width
-        imageHeight = outputimage.Height
+        imageWidth = sourceImage.Width
+        imageHeight = sourceImage.Height
 
         Bitmap_F = New Bitmap(imageWidth, imageHeight)
         graphic_F = Graphics.FromImage(Bitmap_F)
 
         ' The source rectangle is the whole image, so the copy is never cropped or scaled.
-        graphic_F.DrawImage(outputimage, Rect, 0, 0, imageWidth, imageHeight, GraphicsUnit.Pixel, imageAttributes)
+        graphic_F.DrawImage(sourceImage, Rect, 0, 0, imageWidth, imageHeight, GraphicsUnit.Pixel, imageAttributes)
         graphic_F.Dispose()
         imageAttributes.Dispose()
 
@@ -143,22 +141,22 @@ Partial Public Class MainSelection
                 Case 1
                     Countnumber(0) += 1
                     ' With TimeLimit 10, counts 1 to 9 give alpha 0.9 down to 0.1. On the 10th
-                    ' tick the page is gone and the fade-in of TempBoolean starts.
+                    ' tick the page is gone and the fade-in of NextPage starts.
                     If Countnumber(0) < TimeLimit Then
                         MainGraphics.Clear(Me.BackColor)
-                        Dim someI As Integer
+                        Dim ButtonIndex As Integer
 
-                        For someI = 1 To AllButtonMax(ButtonBoolean)
-                            tempImage = changeBrightness(AllButtonImage(ButtonBoolean, someI), 1, 1, 1, (TimeLimit - Countnumber(0)) / TimeLimit)
-                            MainGraphics.DrawImage(tempImage, AllButtonRectanlge(ButtonBoolean, someI))
+                        For ButtonIndex = 1 To AllButtonMax(CurrentPage)
+                            tempImage = changeBrightness(AllButtonImage(CurrentPage, ButtonIndex), 1, 1, 1, (TimeLimit - Countnumber(0)) / TimeLimit)
+                            MainGraphics.DrawImage(tempImage, AllButtonRectanlge(CurrentPage, ButtonIndex))
                             tempImage.Dispose()
                         Next
                         DrawFinish()
                     Else
-                        ' ButtonBoolean still names the old page during the fade-out. Fade(2)
-                        ' switches it to TempBoolean.
+                        ' CurrentPage still names the old page during the fade-out. Fade(2)
+                        ' switches it to NextPage.
                         MainGraphics.Clear(Me.BackColor)
-                        Fade(2, TempBoolean)
+                        Fade(2, NextPage)
                     End If
                 Case 2
                     Countnumber(0) += 1
@@ -167,16 +165,16 @@ Partial Public Class MainSelection
                     ' returns to idle.
                     If Countnumber(0) < TimeLimit Then
                         MainGraphics.Clear(Me.BackColor)
-                        Dim someI As Integer
-                        For someI = 1 To AllButtonMax(ButtonBoolean)
-                            tempImage = changeBrightness(AllButtonImage(ButtonBoolean, someI), 1, 1, 1, Countnumber(0) / TimeLimit)
-                            MainGraphics.DrawImage(tempImage, AllButtonRectanlge(ButtonBoolean, someI).Location)
+                        Dim ButtonIndex As Integer
+                        For ButtonIndex = 1 To AllButtonMax(CurrentPage)
+                            tempImage = changeBrightness(AllButtonImage(CurrentPage, ButtonIndex), 1, 1, 1, Countnumber(0) / TimeLimit)
+                            MainGraphics.DrawImage(tempImage, AllButtonRectanlge(CurrentPage, ButtonIndex).Location)
                             tempImage.Dispose()
 
                         Next
                         DrawFinish()
                     Else
-                        Fade(0, ButtonBoolean)
+                        Fade(0, CurrentPage)
                     End If
                 Case 3
 
@@ -188,24 +186,24 @@ Partial Public Class MainSelection
                         Countnumber(0) = 1
                     End If
                     MainGraphics.Clear(Me.BackColor)
-                    Dim someI As Integer
-                    For someI = 1 To AllButtonMax(whichButton.X)
-                        Select Case someI
+                    Dim ButtonIndex As Integer
+                    For ButtonIndex = 1 To AllButtonMax(whichButton.X)
+                        Select Case ButtonIndex
                             Case whichButton.Y
-                                Dim AMsource As Image = AllButtonImage(whichButton.X, someI)
-                                ' middleman runs 1 to 100. From 1 to 50 alpha falls from 0.99 to
+                                Dim Source As Image = AllButtonImage(whichButton.X, ButtonIndex)
+                                ' Phase runs 1 to 100. From 1 to 50 alpha falls from 0.99 to
                                 ' 0.5, and from 51 to 100 it climbs back from 0.5 to 1.0.
-                                Dim middleman As Integer = Countnumber(0) Mod TimeLimit + 1
-                                Select Case middleman
+                                Dim Phase As Integer = Countnumber(0) Mod TimeLimit + 1
+                                Select Case Phase
                                     Case 1 To TimeLimit \ 2
-                                        tempImage = changeBrightness(AMsource, 1, 1, 1, 1 - (middleman / TimeLimit))
+                                        tempImage = changeBrightness(Source, 1, 1, 1, 1 - (Phase / TimeLimit))
                                     Case (TimeLimit \ 2) + 1 To TimeLimit
-                                        tempImage = changeBrightness(AMsource, 1, 1, 1, 1 - ((TimeLimit + 1 - middleman) / TimeLimit))
+                                        tempImage = changeBrightness(Source, 1, 1, 1, 1 - ((TimeLimit + 1 - Phase) / TimeLimit))
                                 End Select
                                 MainGraphics.DrawImage(tempImage, AllButtonRectanlge(whichButton.X, whichButton.Y))
                                 tempImage.Dispose()
                             Case Else
-                                MainGraphics.DrawImage(AllButtonImage(whichButton.X, someI), AllButtonRectanlge(whichButton.X, someI))
+                                MainGraphics.DrawImage(AllButtonImage(whichButton.X, ButtonIndex), AllButtonRectanlge(whichButton.X, ButtonIndex))
                         End Select
                     Next
                     DrawFinish()
@@ -216,12 +214,12 @@ Partial Public Class MainSelection
 
                     ' Countnumber(0) doubles as the button index here, so every button of the page
                     ' is drawn in one tick before going idle.
-                    Do While Countnumber(0) <= AllButtonMax(ButtonBoolean)
-                        MainGraphics.DrawImage(AllButtonImage(ButtonBoolean, Countnumber(0)), AllButtonRectanlge(ButtonBoolean, Countnumber(0)))
+                    Do While Countnumber(0) <= AllButtonMax(CurrentPage)
+                        MainGraphics.DrawImage(AllButtonImage(CurrentPage, Countnumber(0)), AllButtonRectanlge(CurrentPage, Countnumber(0)))
                         Countnumber(0) += 1
                     Loop
                     DrawFinish()
-                    Fade(0, ButtonBoolean)
+                    Fade(0, CurrentPage)
 
                 Case 5
                     If Countnumber(0) < 100000 Then
@@ -230,36 +228,36 @@ Partial Public Class MainSelection
                         Countnumber(0) = 1
                     End If
                     MainGraphics.Clear(Me.BackColor)
-                    Dim someI As Integer
-                    For someI = 1 To AllButtonMax(whichButton.X)
-                        Select Case someI
+                    Dim ButtonIndex As Integer
+                    For ButtonIndex = 1 To AllButtonMax(whichButton.X)
+                        Select Case ButtonIndex
                             Case whichButton.Y
-                                Dim AMsource As Image = AllButtonImage(whichButton.X, someI)
+                                Dim Source As Image = AllButtonImage(whichButton.X, ButtonIndex)
                                 ' With TimeLimit 30 the bands are 5 ticks wide, with edges at 5,
                                 ' 10, 15, 20, 25 and 30. Each band ramps one channel while the
-                                ' others stay fixed. For example, middleman 3 gives red 0 and
+                                ' others stay fixed. For example, Phase 3 gives red 0 and
                                 ' green 1 - 2*3/10 = 0.4.
-                                Dim middleman As Integer = Countnumber(0) Mod TimeLimit + 1
-                                Select Case middleman
+                                Dim Phase As Integer = Countnumber(0) Mod TimeLimit + 1
+                                Select Case Phase
                                     Case 1 To TimeLimit \ 3 \ 2
-                                        tempImage = changeBrightness(AMsource, 0, 1 - 2 * (middleman / (TimeLimit \ 3)), 1, 1)
+                                        tempImage = changeBrightness(Source, 0, 1 - 2 * (Phase / (TimeLimit \ 3)), 1, 1)
                                     Case (TimeLimit \ 3 \ 2) + 1 To TimeLimit \ 3
-                                        tempImage = changeBrightness(AMsource, 1 + (2 * (middleman - TimeLimit \ 3) / (TimeLimit \ 3)), 0, 1, 1)
+                                        tempImage = changeBrightness(Source, 1 + (2 * (Phase - TimeLimit \ 3) / (TimeLimit \ 3)), 0, 1, 1)
                                     Case (TimeLimit \ 3) + 1 To TimeLimit \ 2
-                                        tempImage = changeBrightness(AMsource, 1, 0, 1 - 2 * ((middleman - TimeLimit \ 3) / (TimeLimit \ 3)), 1)
+                                        tempImage = changeBrightness(Source, 1, 0, 1 - 2 * ((Phase - TimeLimit \ 3) / (TimeLimit \ 3)), 1)
                                     Case (TimeLimit \ 2) + 1 To TimeLimit \ 6 * 4
-                                        tempImage = changeBrightness(AMsource, 1, 1 - (2 * (TimeLimit \ 3 + 1 - (middleman - TimeLimit \ 3)) / (TimeLimit \ 3)), 0, 1)
+                                        tempImage = changeBrightness(Source, 1, 1 - (2 * (TimeLimit \ 3 + 1 - (Phase - TimeLimit \ 3)) / (TimeLimit \ 3)), 0, 1)
                                     Case (TimeLimit \ 6 * 4) + 1 To TimeLimit \ 6 * 5
-                                        tempImage = changeBrightness(AMsource, 1 - 2 * ((middleman - TimeLimit \ 3 * 2) / (TimeLimit \ 3)), 1, 0, 1)
+                                        tempImage = changeBrightness(Source, 1 - 2 * ((Phase - TimeLimit \ 3 * 2) / (TimeLimit \ 3)), 1, 0, 1)
                                     Case (TimeLimit \ 6 * 5) + 1 To TimeLimit
-                                        tempImage = changeBrightness(AMsource, 0, 1, 1 - 2 * (TimeLimit \ 3 + 1 - (middleman - TimeLimit \ 3 * 2)) / (TimeLimit \ 3), 1)
+                                        tempImage = changeBrightness(Source, 0, 1, 1 - 2 * (TimeLimit \ 3 + 1 - (Phase - TimeLimit \ 3 * 2)) / (TimeLimit \ 3), 1)
                                 End Select
 
                                 MainGraphics.DrawImage(tempImage, AllButtonRectanlge(whichButton.X, whichButton.Y))
                                 tempImage.Dispose()
 
                             Case Else
-                                MainGraphics.DrawImage(AllButtonImage(whichButton.X, someI), AllButtonRectanlge(whichButton.X, someI))
+                                MainGraphics.DrawImage(AllButtonImage(whichButton.X, ButtonIndex), AllButtonRectanlge(whichButton.X, ButtonIndex))
                         End Select
                     Next
                     DrawFinish()
@@ -267,26 +265,26 @@ Partial Public Class MainSelection
                     Countnumber(0) += 1
 
                     MainGraphics.Clear(Me.BackColor)
-                    Dim someI As Integer
-                    For someI = 1 To AllButtonMax(whichButton.X)
-                        Select Case someI
+                    Dim ButtonIndex As Integer
+                    For ButtonIndex = 1 To AllButtonMax(whichButton.X)
+                        Select Case ButtonIndex
                             Case whichButton.Y
-                                Dim AMsource As Image = AllButtonImage(whichButton.X, someI)
+                                Dim Source As Image = AllButtonImage(whichButton.X, ButtonIndex)
                                 ' Count 1 gives number 2 and a red factor of 0.6. By count 5
                                 ' (number 6) the factor is -0.2, which clamps red to 0.
                                 Dim number As Integer = Countnumber(0) Mod TimeLimit + 1
-                                tempImage = changeBrightness(AMsource, 1 - 2 * (number / (TimeLimit \ 3)), 1, 1, 1)
+                                tempImage = changeBrightness(Source, 1 - 2 * (number / (TimeLimit \ 3)), 1, 1, 1)
                                 MainGraphics.DrawImage(tempImage, AllButtonRectanlge(whichButton.X, whichButton.Y))
                                 tempImage.Dispose()
                             Case Else
-                                MainGraphics.DrawImage(AllButtonImage(whichButton.X, someI), AllButtonRectanlge(whichButton.X, someI))
+                                MainGraphics.DrawImage(AllButtonImage(whichButton.X, ButtonIndex), AllButtonRectanlge(whichButton.X, ButtonIndex))
                         End Select
                     Next
                     DrawFinish()
                     ' TimeLimit \ 3 \ 2 = 5, so the red flash lasts 5 ticks before the colour
                     ' cycle takes over.
                     If Countnumber(0) >= TimeLimit \ 3 \ 2 Then
-                        Fade(5, ButtonBoolean)
+                        Fade(5, CurrentPage)
                     End If
             End Select
 
@@ -306,9 +304,9 @@ Partial Public Class MainSelection
         If TimerStart.Enabled = False And Trigger(0) <> 1 And Trigger(0) <> 2 Then
             Dim TouchPoint As New Point()
             If ButtonRegion.IsVisible(MouseX, MouseY) Then
-                For Counter = 1 To AllButtonMax(ButtonBoolean)
-                    If AllButtonRegion(ButtonBoolean, Counter).IsVisible(MouseX, MouseY) Then
-                        TouchPoint = New Point(ButtonBoolean, Counter)
+                For Counter = 1 To AllButtonMax(CurrentPage)
+                    If AllButtonRegion(CurrentPage, Counter).IsVisible(MouseX, MouseY) Then
+                        TouchPoint = New Point(CurrentPage, Counter)
                     End If
                 Next
             End If
@@ -318,16 +316,16 @@ Partial Public Class MainSelection
                     ButtonTouch = True
                     retVal = mciSendString("seek SelectMove to start", vbNullString, 0, 0)
                     retVal = mciSendString("play SelectMove", vbNullString, 0, 0)
-                    If ButtonBoolean = 1 Or ButtonBoolean = 2 Then
-                        Fade(6, ButtonBoolean)
+                    If CurrentPage = 1 Or CurrentPage = 2 Then
+                        Fade(6, CurrentPage)
                     Else
-                        Fade(3, ButtonBoolean)
+                        Fade(3, CurrentPage)
                     End If
                 End If
             ElseIf ButtonTouch = True Then
                 ButtonTouch = False
                 whichButton = TouchPoint
-                Fade(4, ButtonBoolean)
+                Fade(4, CurrentPage)
             End If
         End If
     End Sub
@@ -382,15 +380,15 @@ Partial Public Class MainSelection
         Me.Show()
     End Sub
     ''' <summary>
-    ''' Makes SelectItem the current page and rebuilds ButtonRegion as the union of all of its
+    ''' Makes Page the current page and rebuilds ButtonRegion as the union of all of its
     ''' button outlines.
     ''' </summary>
-    Private Sub ButtonChange(ByVal SelectItem As Integer)
+    Private Sub ButtonChange(ByVal Page As Integer)
         MainPath = New System.Drawing.Drawing2D.GraphicsPath
-        ButtonBoolean = SelectItem
+        CurrentPage = Page
 
-        For Counter = 1 To AllButtonMax(SelectItem)
-            DrawRegion(MainPath, New Point(SelectItem, Counter))
+        For Counter = 1 To AllButtonMax(Page)
+            DrawRegion(MainPath, New Point(Page, Counter))
         Next
         ButtonRegion = New Region(MainPath)
         MainGraphics.Clear(Me.BackColor)
@@ -398,11 +396,11 @@ Partial Public Class MainSelection
         MainGraphics.DrawPath(Pens.Black, MainPath)
     End Sub
 
-    Public Sub ButtonGoes(ByVal whichButtonQ As Point)
+    Public Sub ButtonGoes(ByVal Button As Point)
 
-        Select Case whichButtonQ.X
+        Select Case Button.X
             Case 0
-                Select Case whichButtonQ.Y
+                Select Case Button.Y
                     Case 1
                         ' Main page: button 1 leads to the credits page (4), 2 to the first stage
                         ' page (1), 3 to the instructions (3), and 4 opens the map designer.
@@ -428,7 +426,7 @@ Partial Public Class MainSelection
                 ' Buttons 1 to 10 on this page start stages 1 to 10. Button 11 goes to page 2 and
                 ' button 12 back to the main page.
                 For i = 1 To 10
-                    Select Case whichButtonQ.Y
+                    Select Case Button.Y
                         Case i
                             MapTest.NonStage = True
                             MapTest.StagePubInt = i
@@ -447,7 +445,7 @@ Partial Public Class MainSelection
                 Next
             Case 2
                 For i = 0 To 10
-                    Select Case whichButtonQ.Y
+                    Select Case Button.Y
                         Case i
                             MapTest.NonStage = True
                             ' On page 2, button Y starts stage Y + 10, so this page covers stages
@@ -483,7 +481,6 @@ Partial Public Class MainSelection
     ''' called.
     ''' </summary>
     Public Sub DrawRegion(ByVal Path As Drawing2D.GraphicsPath, ByVal Point As Point)
-        Dim ugo As Integer = Point.X
         Path.AddPolygon(PutRectangle(AllButtonRectanlge(Point.X, Point.Y).Location, AllButtonImage(Point.X, Point.Y).Size))
     End Sub
 
@@ -667,28 +664,28 @@ Partial Public Class MainSelection
     End Sub
 
     ''' <summary>
-    ''' Pui becomes the new animation state and restarts its counter. For a fade-out (1) the target
-    ''' page is kept in TempBoolean, so the current page can still be drawn while it fades. States 2
+    ''' State becomes the new animation state and restarts its counter. For a fade-out (1) the target
+    ''' page is kept in NextPage, so the current page can still be drawn while it fades. States 2
     ''' and 4 switch the page and its hit region at once.
     ''' </summary>
-    Private Sub Fade(ByVal Pui As Integer, ByVal selectItem As Integer)
-        Trigger(0) = Pui
+    Private Sub Fade(ByVal State As Integer, ByVal Page As Integer)
+        Trigger(0) = State
         Countnumber(0) = 0
-        Select Case Pui
+        Select Case State
             Case 1
-                TempBoolean = selectItem
+                NextPage = Page
             Case Else
-                ButtonBoolean = selectItem
+                CurrentPage = Page
         End Select
-        Select Case Pui
+        Select Case State
             Case 1
 
             Case 2
-                ButtonChange(ButtonBoolean)
+                ButtonChange(CurrentPage)
             Case 3
 
             Case 4
-                ButtonChange(ButtonBoolean)
+                ButtonChange(CurrentPage)
         End Select
     End Sub
 

@@ -12,7 +12,7 @@ Public Class MenuTests
     End Function
 
     Private Function Page(ByVal Menu As MainSelection) As Integer
-        Return GetField(Menu, "ButtonBoolean")
+        Return GetField(Menu, "CurrentPage")
     End Function
 
     Private Function Centre(ByVal Menu As MainSelection, ByVal OnPage As Integer, ByVal Button As Integer) As Point
