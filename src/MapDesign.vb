@@ -13,16 +13,16 @@ Public Class MapDesign
     ''' </summary>
     Dim OSM(MapSaveIntX, MapSaveIntY, 2000) As Integer
     ''' <summary>
-    ''' Undo snapshots. The third index is the snapshot slot, and it is indexed by OSCZData.
+    ''' Undo snapshots. The third index is the snapshot slot, and it is indexed by OSUndoSlot.
     ''' </summary>
-    Dim OSMCZ(MapSaveIntX, MapSaveIntY, 2000) As Integer
+    Dim OSMUndo(MapSaveIntX, MapSaveIntY, 2000) As Integer
     Dim OSCZX(MapSaveIntX) As Integer
     Dim OSCZY(MapSaveIntY) As Integer
     ''' <summary>
-    ''' Top undo slot in OSMCZ. It starts at 1 and MouseDown increments it before writing, so the
+    ''' Top undo slot in OSMUndo. It starts at 1 and MouseDown increments it before writing, so the
     ''' first snapshot goes to slot 2.
     ''' </summary>
-    Dim OSCZData As Integer = 1
+    Dim OSUndoSlot As Integer = 1
     ''' <summary>
     ''' Scroll offset in tiles, added to the cursor tile to get the map cell.
     ''' </summary>
@@ -82,7 +82,7 @@ Public Class MapDesign
     ''' <summary>
     ''' Held state of Ctrl (0) and Z (1). KeyDown sets each to 1, and KeyUp sets it back to 0.
     ''' </summary>
-    Dim Controlc70(1) As Integer
+    Dim CtrlZHeld(1) As Integer
     Dim MapTestBoolean As Boolean = False
     Dim MapTestInt As Integer = 0
     Dim MapTestAlpha() As String = {"a", "b", "c", "d", "e"}
@@ -132,7 +132,7 @@ Public Class MapDesign
         Me.Show()
         Me.Focus()
         OSRun = True 'put in game loop on
-        System.IO.Directory.CreateDirectory("Custom Maps")
+        System.IO.Directory.CreateDirectory(SaveFilePath)
 
         DescripStrings(0) = "Basic block"
         DescripStrings(1) = "Slow block"
@@ -320,9 +320,7 @@ Public Class MapDesign
 
 
             Case Keys.M
-                Dim InputMapSave As String
-                InputMapSave = Nothing
-                InputMapSave = InputBox("Type the map name", "Map Save")
+                Dim InputMapSave As String = InputBox("Type the map name", "Map Save")
                 SaveMapName = InputMapSave
                 ' InputBox returns an empty string on Cancel or on no input, and nothing is saved
                 ' then.
@@ -370,10 +368,8 @@ Public Class MapDesign
 
                 Next
             Case Keys.T
-                Dim InputMapSave As String
-                InputMapSave = Nothing
                 MapTestInt += 1
-                InputMapSave = "InstantTest" & MapTestInt
+                Dim InputMapSave As String = "InstantTest" & MapTestInt
                 SaveMapName = InputMapSave
                 If InputMapSave = "" Then
 
@@ -381,7 +377,7 @@ Public Class MapDesign
                     MapTestBoolean = True
                     ' MapSaving moves the file into Custom Maps, so the test path points at where
                     ' the file ends up, not where it is first written.
-                    MapTestName = Path.Combine(New String() {Application.StartupPath & "\" & "Custom Maps" & "\" & SaveMapName & ".omp"})
+                    MapTestName = MapOutputSource & SaveMapName & ".omp"
                     MapSaving(InputMapSave)
                 End If
             Case Keys.Escape
@@ -411,23 +407,23 @@ Public Class MapDesign
         ' These flags are checked after the Select, so Ctrl and Z together trigger undo whichever
         ' key is pressed second.
         If e.KeyCode = Keys.ControlKey Then
-            Controlc70(0) = 1
+            CtrlZHeld(0) = 1
         End If
         If e.KeyCode = Keys.Z Then
-            Controlc70(1) = 1
+            CtrlZHeld(1) = 1
         End If
 
         ' Ctrl+Z restores the newest snapshot and then steps back one slot. Slot 1 is never
-        ' written, so undo stops once OSCZData is back to 1. It restores the same columns 0 to
+        ' written, so undo stops once OSUndoSlot is back to 1. It restores the same columns 0 to
         ' 1000 and rows 5 to 19 that MouseDown saves.
-        If Controlc70(0) = 1 And Controlc70(1) = 1 Then
-            If OSCZData > 1 Then
+        If CtrlZHeld(0) = 1 And CtrlZHeld(1) = 1 Then
+            If OSUndoSlot > 1 Then
                 For X As Integer = 0 To 1000
                     For Y As Integer = 0 To 14
-                        OSM(X, Y + 5, 0) = OSMCZ(X, Y + 5, OSCZData)
+                        OSM(X, Y + 5, 0) = OSMUndo(X, Y + 5, OSUndoSlot)
                     Next
                 Next
-                OSCZData = OSCZData - 1
+                OSUndoSlot = OSUndoSlot - 1
 
             End If
         End If
@@ -443,8 +439,8 @@ Public Class MapDesign
         CursorLocationX = Math.Floor(e.X / OSTileSize)
         CursorLocationY = Math.Floor(e.Y / OSTileSize)
         OSRun = True
-        MapUICursorLocX = Math.Floor(e.X)
-        MapUICursorLocY = Math.Floor(e.Y)
+        MapUICursorLocX = e.X
+        MapUICursorLocY = e.Y
 
         ' Palette cells are 40 px wide from SpecialLongWidth, in rows starting at y 224, 264, 304
         ' and 344. Both bounds are inclusive, so a shared edge pixel matches two cells and the
@@ -674,16 +670,16 @@ Public Class MapDesign
             End If
 
             ' Take an undo snapshot before BlockBrushFunction paints at the end of this handler,
-            ' so Ctrl+Z brings back the map as it was before the click. Snapshot slot OSCZData
+            ' so Ctrl+Z brings back the map as it was before the click. Snapshot slot OSUndoSlot
             ' holds columns 0 to 1000 and rows 5 to 19. Once slot 2000, the last, is reached,
             ' each new snapshot takes that slot again.
-            If OSCZData < 2000 Then
-                OSCZData = OSCZData + 1
+            If OSUndoSlot < 2000 Then
+                OSUndoSlot = OSUndoSlot + 1
             End If
 
             For x As Integer = 0 To 1000
                 For y As Integer = 0 To 14
-                    OSMCZ(x, y + 5, OSCZData) = OSM(x, y + 5, 0)
+                    OSMUndo(x, y + 5, OSUndoSlot) = OSM(x, y + 5, 0)
                 Next
             Next
 
@@ -691,9 +687,7 @@ Public Class MapDesign
 
         If MapUICursorLocX >= SpecialLongWidth + 16 And MapUICursorLocX <= SpecialLongWidth + 16 + 20 Then
             If MapUICursorLocY >= 16 And MapUICursorLocY <= 39 Then
-                Dim InputMapSave As String
-                InputMapSave = Nothing
-                InputMapSave = InputBox("Type the map name", "Map Save")
+                Dim InputMapSave As String = InputBox("Type the map name", "Map Save")
                 SaveMapName = InputMapSave
                 If InputMapSave = "" Then
 
@@ -710,16 +704,14 @@ Public Class MapDesign
         If MapUICursorLocX >= SpecialLongWidth + 180 And MapUICursorLocX <= SpecialLongWidth + 180 + 30 Then
 
             If MapUICursorLocY >= 56 And MapUICursorLocY <= 88 Then
-                Dim InputMapSave As String
-                InputMapSave = Nothing
                 MapTestInt += 1
-                InputMapSave = "InstantTest" & MapTestInt
+                Dim InputMapSave As String = "InstantTest" & MapTestInt
                 SaveMapName = InputMapSave
                 If InputMapSave = "" Then
 
                 Else
                     MapTestBoolean = True
-                    MapTestName = Path.Combine(New String() {Application.StartupPath & "\" & "Custom Maps" & "\" & SaveMapName & ".omp"})
+                    MapTestName = MapOutputSource & SaveMapName & ".omp"
                     MapSaving(InputMapSave)
                 End If
             End If
@@ -978,11 +970,8 @@ Public Class MapDesign
         MapLoad.InitialDirectory = Path.Combine(Application.StartupPath, SaveFilePath)
         MapLoad.RestoreDirectory = True
         DialogResult = MapLoad.ShowDialog
-        Dim MapOpen As StreamReader
         If DialogResult = Windows.Forms.DialogResult.OK Then
-            MapOpen = New StreamReader(MapLoad.FileName)
             MapLoading(MapLoad.FileName)
-            MapOpen.Close()
 
         ElseIf DialogResult = Windows.Forms.DialogResult.Cancel Then
 
@@ -997,10 +986,10 @@ Public Class MapDesign
 
     Private Sub mapdesign_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.ControlKey Then
-            Controlc70(0) = 0
+            CtrlZHeld(0) = 0
         End If
         If e.KeyCode = Keys.Z Then
-            Controlc70(1) = 0
+            CtrlZHeld(1) = 0
         End If
     End Sub
 
