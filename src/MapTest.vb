@@ -92,7 +92,7 @@ Public Class MapTest
     Dim PlayerBoostLocY As Integer
     'Trap/Blocks Data
     Dim BlankBoolean As Boolean = False
-    Dim OSMTrap(MapSaveIntX, 30, 0) As Integer 'Traps data
+    Dim OSMTrap(MapSaveIntX, MapSaveIntY, 0) As Integer 'Traps data
     Dim OSMTrapTimer As Integer
     Dim OSMTrapFinalInt As Integer
     Dim OSMAnimTrapFinalInt As Integer
@@ -105,8 +105,8 @@ Public Class MapTest
     Dim OSMTrapColorInt As Integer = 0
 
     'Trap Backup INT
-    Dim OSMTrapBackUp(MapSaveIntX, 30, 0) As Integer
-    Dim OSMTrapBackUpY(MapSaveIntX, 30, 0) As Integer
+    Dim OSMTrapBackUp(MapSaveIntX, MapSaveIntY, 0) As Integer
+    Dim OSMTrapBackUpY(MapSaveIntX, MapSaveIntY, 0) As Integer
     ''' <summary>
     ''' Counters for the vertical (0) and horizontal (1) beam backups. Beams only start toggling
     ''' after more than 500 cell copies have been made for that direction.
@@ -206,7 +206,7 @@ Public Class MapTest
     Public StagePubInt As Integer
 
     Dim StageDistString As String
-    Dim newcoun As Integer = 0
+    Dim LastSeparator As Integer = 0
     Dim StageString As String
     Dim StageInt As Integer = 1
     Dim StageIntCheck(20) As String
@@ -264,7 +264,7 @@ Public Class MapTest
             MapLoading(MapDesign.MapTestName)
         Else
             ' Reads Stage\Stage<StagePubInt>.omp under the program folder.
-            MapLoading(IO.Path.Combine(Application.StartupPath & "\Stage\Stage" & StagePubInt & ".omp"))
+            MapLoading(Application.StartupPath & "\Stage\Stage" & StagePubInt & ".omp")
             MainSelection.Close()
             MainSelection.Dispose()
         End If
@@ -526,7 +526,7 @@ Public Class MapTest
             If OSAnimationInterval > 100 Then
                 MPosXDie = 0
                 PlayerSizeYDebug = 0
-                PlayerSizeY = 32
+                PlayerSizeY = OSTileSize
                 PlayerMaxSizeX = 0
                 PlayerMaxSizeY = 0
                 OSMX = 5
@@ -590,10 +590,10 @@ Public Class MapTest
         ' between them change, and only when the 14 has the larger row index; otherwise the range
         ' is empty.
         For countX = 0 To MapSaveIntX
-            For countY = 0 To 30
+            For countY = 0 To MapSaveIntY
 
                 If OSM(countX, countY, 1) = 13 Then
-                    For countY2 = 0 To 30
+                    For countY2 = 0 To MapSaveIntY
                         If OSM(countX, countY2, 1) = 14 Then
                             For BC4 = countY + 1 To countY2 - 1
                                 ' The first passes copy the original tiles. After that the cells
@@ -625,7 +625,7 @@ Public Class MapTest
         ' Horizontal beams: a 17 and an 18 in the same row, and the cells strictly between them get
         ' 19 while active.
         For countX = 0 To MapSaveIntX
-            For countY = 0 To 30
+            For countY = 0 To MapSaveIntY
                 If OSM(countX, countY, 1) = 17 Then
                     For countY2 = 0 To MapSaveIntX
                         If OSM(countY2, countY, 1) = 18 Then
@@ -717,7 +717,7 @@ Public Class MapTest
                     MainMS = 0
                     MPosX = 0
                     ' Realigns the scroll start with the tile the player died on.
-                    OSMX = Int(MainPosX) / 32
+                    OSMX = Int(MainPosX) / OSTileSize
                     retVal = mciSendString("seek DieExplode to start", Nothing, 0, 0)
                     retVal = mciSendString("play DieExplode", Nothing, 0, 0)
                     MStart = False
@@ -738,12 +738,12 @@ Public Class MapTest
 
     'Middle Movement Block
 
-    Public Function MCancelMove(hue As Integer) As Boolean
+    Public Function MCancelMove(Direction As Integer) As Boolean
         ' Returns True and nudges the player 5 pixels when a trap code lies on the checked row in
         ' the player's column or the next one; the caller then skips its vertical step. Always
         ' returns False while UB is active.
         If UBBoolean = False Then
-            Select Case hue
+            Select Case Direction
                 ' Case 2 checks row Ceiling(Y / 32) + 4, moves down and clears the up flags.
                 Case 2
                     For XY = 0 To OSTrapMaxInt
@@ -1148,7 +1148,7 @@ Public Class MapTest
             If OSM(Math.Floor(MainPosX / OSTileSize) + 6, MainPosY / OSTileSize + 5, 1) = 4 Or
                 OSM(Math.Floor(MainPosX / OSTileSize) + 5, MainPosY / OSTileSize + 5, 1) = 4 Then
                 For checkX = 0 To MapSaveIntX
-                    For checkY = 0 To 30
+                    For checkY = 0 To MapSaveIntY
 
                         If OSM(checkX, checkY, 0) = 5 Then
                             retVal = mciSendString("seek TeleportSFX to start", Nothing, 0, 0)
@@ -1165,7 +1165,7 @@ Public Class MapTest
             If OSM(Math.Floor(MainPosX / OSTileSize) + 6, MainPosY / OSTileSize + 5, 1) = 6 Or
                 OSM(Math.Floor(MainPosX / OSTileSize) + 5, MainPosY / OSTileSize + 5, 1) = 6 Then
                 For checkX = 0 To MapSaveIntX
-                    For checkY = 0 To 30
+                    For checkY = 0 To MapSaveIntY
 
                         If OSM(checkX, checkY, 0) = 7 Then
                             retVal = mciSendString("seek TeleportSFX to start", Nothing, 0, 0)
@@ -1181,7 +1181,7 @@ Public Class MapTest
             If OSM(Math.Floor(MainPosX / OSTileSize) + 6, MainPosY / OSTileSize + 5, 1) = 8 Or
                 OSM(Math.Floor(MainPosX / OSTileSize) + 5, MainPosY / OSTileSize + 5, 1) = 8 Then
                 For checkX = 0 To MapSaveIntX
-                    For checkY = 0 To 30
+                    For checkY = 0 To MapSaveIntY
 
                         If OSM(checkX, checkY, 0) = 9 Then
                             retVal = mciSendString("seek TeleportSFX to start", Nothing, 0, 0)
@@ -1201,11 +1201,11 @@ Public Class MapTest
     ''' </summary>
     Public Sub PowerUpGraphics()
         If BDBoolean = True And GameVictory = False Then
-            OSGraphic.DrawImage(OSChar, New Rectangle(BDLocX, BDLocY, 32, 32), New Rectangle(BDAnimRun * OSTileSize, 2 * OSTileSize, OSTileSize, OSTileSize), GraphicsUnit.Pixel)
+            OSGraphic.DrawImage(OSChar, New Rectangle(BDLocX, BDLocY, OSTileSize, OSTileSize), New Rectangle(BDAnimRun * OSTileSize, 2 * OSTileSize, OSTileSize, OSTileSize), GraphicsUnit.Pixel)
         End If
         If PowerUpBoolean = True Then
             OSGraphic.FillRectangle(Brushes.Black, New Rectangle(0, 0, 5 * OSTileSize, Me.Height))
-            OSGraphic.DrawImage(ImageSource.PowerUpImg.Image, New Rectangle(0, 0, 160, Me.Height))
+            OSGraphic.DrawImage(ImageSource.PowerUpImg.Image, New Rectangle(0, 0, 5 * OSTileSize, Me.Height))
 
             For Count = 0 To 2
                 OSGraphic.DrawImage(PowerUpIcons, New Rectangle(2 * OSTileSize, Count * OSTileSize + 32, OSTileSize, OSTileSize), New Rectangle(0 * OSTileSize, (Count + 16) * OSTileSize, OSTileSize, OSTileSize), GraphicsUnit.Pixel)
@@ -1294,16 +1294,16 @@ Public Class MapTest
                 MStart = True
                 ReadyBoolean = 0
                 'SCORE
-                Dim HorizontalSort() As Integer = Biggestthree(CheckAllUser(StageIntCheck(StagePubInt)))
-                Dim DistanceSort() As String = CheckAllUser(StageIntData(StagePubInt))
-                Dim NameSort() As String = CheckAllUser(StageIntNameCheck(StagePubInt))
+                Dim ScoreOrder() As Integer = RankByScore(SplitEntries(StageIntCheck(StagePubInt)))
+                Dim Distances() As String = SplitEntries(StageIntData(StagePubInt))
+                Dim Names() As String = SplitEntries(StageIntNameCheck(StagePubInt))
                 StageString = ""
                 StageDistString = ""
                 For C = 0 To 6
-                    If HorizontalSort(C) <> -1 Then
+                    If ScoreOrder(C) <> -1 Then
 
-                        StageString = StageString & NameSort(HorizontalSort(C)) & vbNewLine
-                        StageDistString = StageDistString & DistanceSort(HorizontalSort(C)) & vbNewLine
+                        StageString = StageString & Names(ScoreOrder(C)) & vbNewLine
+                        StageDistString = StageDistString & Distances(ScoreOrder(C)) & vbNewLine
 
                     End If
                 Next
@@ -1445,10 +1445,8 @@ Public Class MapTest
                 'Save Data
                 Try
                     ' Any error in this block is caught and ignored.
-                    Dim NameIt As String = Nothing
-
                     ' Entries are split on vbNewLine, so each name takes one line.
-                    NameIt = InputBox("Type your name", "Top Players")
+                    Dim NameIt As String = InputBox("Type your name", "Top Players")
                     Select Case StagePubInt
 
                         Case 1
@@ -1695,18 +1693,18 @@ Public Class MapTest
     ''' and keeps the rows already read.
     ''' </summary>
     Public Sub MapLoading(MapLoadName As String)
-        Dim CheckFolder As System.IO.StreamReader = Nothing
+        Dim reader As System.IO.StreamReader = Nothing
         Try
-            CheckFolder = New System.IO.StreamReader(MapLoadName)
-            Dim txtchecking As String = ""
+            reader = New System.IO.StreamReader(MapLoadName)
+            Dim LoadOutput As String = ""
             Dim ysave As Integer = 0
             Dim xsave As Integer = 0
-            Do While Not CheckFolder.EndOfStream
-                txtchecking = CheckFolder.ReadLine()
+            Do While Not reader.EndOfStream
+                LoadOutput = reader.ReadLine()
 
-                txtchecking = txtchecking.Replace(txtchecking.LastIndexOf(","), "")
-                Dim TheFinalString() As String = Split(txtchecking, ",")
-                For Each i In TheFinalString
+                LoadOutput = LoadOutput.Replace(LoadOutput.LastIndexOf(","), "")
+                Dim Fields() As String = Split(LoadOutput, ",")
+                For Each i In Fields
                     ' Empty fields become 0. A field that is not a number also ends in "Load
                     ' Fail".
                     If i = "" Then
@@ -1723,11 +1721,11 @@ Public Class MapTest
                 xsave = 0
                 ysave += 1
             Loop
-            CheckFolder.Close()
-            CheckFolder.Dispose()
+            reader.Close()
+            reader.Dispose()
         Catch ex As Exception
-            If CheckFolder IsNot Nothing Then
-                CheckFolder.Close()
+            If reader IsNot Nothing Then
+                reader.Close()
             End If
             MsgBox("Load Fail")
 
@@ -1740,61 +1738,61 @@ Public Class MapTest
     End Sub
     ''' <summary>
     ''' Splits a vbNewLine-separated list into entries and leaves the separator count minus one in
-    ''' newcoun. For "a", "b" and "c" joined by vbNewLine (length 7), the separators are at 2 and 5
-    ''' and the result is "a", "b", "c".
+    ''' LastSeparator. For "a", "b" and "c" joined by vbNewLine (length 7), the separators are at 2
+    ''' and 5 and the result is "a", "b", "c".
     ''' </summary>
-    Function CheckAllUser(thenamelist As String) As String()
-        Dim allspots(1000) As Integer
-        Dim allstopper As Integer
-        newcoun = 0
+    Function SplitEntries(EntryList As String) As String()
+        Dim Separators(1000) As Integer
+        Dim Done As Integer
+        LastSeparator = 0
         Dim searchstart As Integer = 1
-        While allstopper = 0
-            ' InStr returns 0 when nothing is found, and Nothing compares as 0 here.
-            If InStr(searchstart, thenamelist, vbNewLine, CompareMethod.Text) <> Nothing Then
+        While Done = 0
+            ' InStr returns 0 when nothing is found.
+            If InStr(searchstart, EntryList, vbNewLine, CompareMethod.Text) <> 0 Then
 
 
-                allspots(newcoun) = InStr(searchstart, thenamelist, vbNewLine, CompareMethod.Text)
-                searchstart = allspots(newcoun) + 1
-                newcoun += 1
+                Separators(LastSeparator) = InStr(searchstart, EntryList, vbNewLine, CompareMethod.Text)
+                searchstart = Separators(LastSeparator) + 1
+                LastSeparator += 1
 
 
             Else
 
-                allstopper = 1
-                newcoun -= 1
+                Done = 1
+                LastSeparator -= 1
             End If
         End While
-        Dim output(newcoun + 1) As String
-        Select Case newcoun
+        Dim output(LastSeparator + 1) As String
+        Select Case LastSeparator
             Case > 1
 
 
-                output(0) = Microsoft.VisualBasic.Left(thenamelist, allspots(0) - 1)
-                For countscore = 1 To newcoun
-                    output(countscore) = Mid(thenamelist, allspots(countscore - 1) + 2, allspots(countscore) - allspots(countscore - 1) - 2)
+                output(0) = Microsoft.VisualBasic.Left(EntryList, Separators(0) - 1)
+                For countscore = 1 To LastSeparator
+                    output(countscore) = Mid(EntryList, Separators(countscore - 1) + 2, Separators(countscore) - Separators(countscore - 1) - 2)
 
                 Next
-                output(newcoun + 1) = Microsoft.VisualBasic.Right(thenamelist, Microsoft.VisualBasic.Len(thenamelist) - allspots(newcoun) - 1)
+                output(LastSeparator + 1) = Microsoft.VisualBasic.Right(EntryList, Microsoft.VisualBasic.Len(EntryList) - Separators(LastSeparator) - 1)
 
             Case = 1
 
-                output(0) = Microsoft.VisualBasic.Left(thenamelist, allspots(0) - 1)
-                output(1) = Mid(thenamelist, allspots(0) + 2, allspots(1) - allspots(0) - 2)
-                output(2) = Microsoft.VisualBasic.Right(thenamelist, Microsoft.VisualBasic.Len(thenamelist) - allspots(1) - 1)
+                output(0) = Microsoft.VisualBasic.Left(EntryList, Separators(0) - 1)
+                output(1) = Mid(EntryList, Separators(0) + 2, Separators(1) - Separators(0) - 2)
+                output(2) = Microsoft.VisualBasic.Right(EntryList, Microsoft.VisualBasic.Len(EntryList) - Separators(1) - 1)
             Case = 0
 
-                output(0) = Microsoft.VisualBasic.Left(thenamelist, allspots(0) - 1)
-                output(1) = Microsoft.VisualBasic.Right(thenamelist, Microsoft.VisualBasic.Len(thenamelist) - allspots(0) - 1)
+                output(0) = Microsoft.VisualBasic.Left(EntryList, Separators(0) - 1)
+                output(1) = Microsoft.VisualBasic.Right(EntryList, Microsoft.VisualBasic.Len(EntryList) - Separators(0) - 1)
 
 
             ' With no separator the whole string is the one entry. A Nothing list gives the marker
-            ' "E m p t y", which Biggestthree tests for.
+            ' "E m p t y", which RankByScore tests for.
             Case = -1
-                If thenamelist <> Nothing Then
+                If EntryList <> Nothing Then
 
-                    output(0) = thenamelist
+                    output(0) = EntryList
                 End If
-                If thenamelist Is Nothing Then
+                If EntryList Is Nothing Then
                     output(0) = "E m p t y"
                 End If
 
@@ -1805,58 +1803,58 @@ Public Class MapTest
    
   
     ''' <summary>
-    ''' Returns 8 slots holding indexes into allpoint in order of falling score, with -1 once the
+    ''' Returns 8 slots holding indexes into Entries in order of falling score, with -1 once the
     ''' entries run out. Scores are read as Double.
     ''' </summary>
-    Private Function Biggestthree(allpoint() As String) As Integer()
-        Dim bigonepoint As Integer
+    Private Function RankByScore(Entries() As String) As Integer()
+        Dim LastRank As Integer
 
-        Dim allinteger(7) As Integer
+        Dim Ranking(7) As Integer
 
-        Dim countpoing As Integer
-        bigonepoint = allinteger.Count() - 1
-        countpoing = 0
-        If allpoint(0) <> "E m p t y" Then
-            Dim allcount(allpoint.Count() - 1) As Double
+        Dim Rank As Integer
+        LastRank = Ranking.Count() - 1
+        Rank = 0
+        If Entries(0) <> "E m p t y" Then
+            Dim Scores(Entries.Count() - 1) As Double
 
-            For cd = 0 To allpoint.Count() - 1
-                allcount(cd) = allpoint(cd)
+            For cd = 0 To Entries.Count() - 1
+                Scores(cd) = Entries(cd)
             Next
-            Array.Sort(allcount)
-            Array.Reverse(allcount)
-            While countpoing < bigonepoint
+            Array.Sort(Scores)
+            Array.Reverse(Scores)
+            While Rank < LastRank
 
 
-                If allpoint.Count() > countpoing Then
+                If Entries.Count() > Rank Then
 
-                    For blindcount = 0 To allcount.Count() - 1
+                    For Entry = 0 To Scores.Count() - 1
                         ' The Contains test stops a tied score from taking the same index twice.
-                        If allpoint(blindcount) = allcount(countpoing) AndAlso System.Linq.Enumerable.Contains(allinteger, blindcount) = False Then
-                            allinteger(countpoing) = blindcount
+                        If Entries(Entry) = Scores(Rank) AndAlso System.Linq.Enumerable.Contains(Ranking, Entry) = False Then
+                            Ranking(Rank) = Entry
                             Exit For
                         End If
                     Next
                 Else
-                    For countscore = countpoing To bigonepoint - 1
-                        allinteger(countscore) = -1
+                    For countscore = Rank To LastRank - 1
+                        Ranking(countscore) = -1
                     Next
-                    countpoing = bigonepoint
+                    Rank = LastRank
                 End If
-                countpoing += 1
+                Rank += 1
             End While
         Else
-            While countpoing <> bigonepoint - 1
+            While Rank <> LastRank - 1
 
 
-                allinteger(countpoing) = -1
+                Ranking(Rank) = -1
 
 
 
-                countpoing += 1
+                Rank += 1
             End While
         End If
 
 
-        Return allinteger
+        Return Ranking
     End Function
 End Class
